@@ -23,8 +23,8 @@ Partial Class FrmSK5017_設定
     'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.CntHP = New cntHaedPanel86.cntHeadPanel86()
-        Me.CntFP = New cntFkeyPanel86.cntFkeyPanel86()
+        Me.CntHP = New cntHaedPanel.cntHeadPanel()
+        Me.CntFP = New cntFkeyPanel.cntFkeyPanel()
         Me.SuspendLayout()
         '
         'CntHP
@@ -56,6 +56,6 @@ Partial Class FrmSK5017_設定
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents CntHP As cntHaedPanel86.cntHeadPanel86
-    Friend WithEvents CntFP As cntFkeyPanel86.cntFkeyPanel86
+    Friend WithEvents CntHP As cntHaedPanel.cntHeadPanel
+    Friend WithEvents CntFP As cntFkeyPanel.cntFkeyPanel
 End Class

@@ -1,4 +1,4 @@
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
 #Region "コントロール"

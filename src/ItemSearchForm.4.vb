@@ -3,12 +3,12 @@ Option Explicit On
 Imports System.Text
 Imports System.Xml.Serialization
 
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
     Private mstr画面定義_File As String = "\INI\SK5017_品番在庫問合せ.xml"
     Private Shift_JIS As Encoding = Encoding.GetEncoding("Shift_JIS")
-    Private serializer As New XmlSerializer(GetType(ItemSearchForm.XmlData))
+    Private serializer As New XmlSerializer(GetType(mFrmSK5017.XmlData))
 
     Public Sub New()
         InitializeComponent()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Xml.Serialization
 Imports System.Text
 
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
 

@@ -4,7 +4,7 @@ Imports GrapeCity.Win.MultiRow
 Imports cntFkeyPanel86
 Imports cntHaedPanel86
 
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
 #Region "メンバー定数－変更不可"

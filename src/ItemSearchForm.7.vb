@@ -5,7 +5,7 @@ Imports GrapeCity.Win.BaseGrid
 Imports MultiRow = GrapeCity.Win.MultiRow
 
 
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits Form
 
     ''' <summary>

@@ -29,7 +29,7 @@ Imports Frmメーカー選択
 Imports Frm部門選択
 
 
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

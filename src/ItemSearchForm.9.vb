@@ -2,7 +2,7 @@ Imports Microsoft.Win32
 Imports GrapeCity.Win.MultiRow
 Imports GrapeCity.Win.BaseGrid
 
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
 #Region "変数定義 "

@@ -1,4 +1,4 @@
-Partial Class ItemSearchForm
+Partial Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
     'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
@@ -1084,7 +1084,7 @@ Partial Class ItemSearchForm
         Me.txt基準日.Text = "9999/99/99"
         Me.txt基準日.Visible = False
         '
-        'ItemSearchForm
+        'mFrmSK5017
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font

@@ -4,7 +4,7 @@ Imports System.Xml.Serialization
 Imports GrapeCity.Win.BaseGrid
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Public Class ItemSearchForm
+Partial Public Class mFrmSK5017
     Inherits System.Windows.Forms.Form
 
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。

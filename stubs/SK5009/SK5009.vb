@@ -1,0 +1,4 @@
+Module SK5009
+    Sub Main()
+    End Sub
+End Module

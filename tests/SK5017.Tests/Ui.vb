@@ -1,0 +1,123 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs the program once per test process, as it starts itself (My.Application on its own STA
+''' thread), and lets the tests act on its screens on that thread, answer its modal dialogs and
+''' press its keys.
+''' </summary>
+Public Module Ui
+    Private mMain As Form
+    Private ReadOnly mLock As New Object
+
+    ''' <summary>The running main screen; starts the program on first use.</summary>
+    Public ReadOnly Property Main As SK5017.mFrmSK5017
+        Get
+            SyncLock mLock
+                If mMain Is Nothing Then
+                    Dim t As New Thread(Sub() SK5017.My.MyProject.Application.Run(New String() {}))
+                    t.SetApartmentState(ApartmentState.STA)
+                    t.IsBackground = True
+                    t.Start()
+                    Dim until As Date = Now.AddSeconds(60)
+                    While mMain Is Nothing OrElse Not mMain.IsHandleCreated OrElse Not mMain.Visible
+                        If Now > until Then Throw New TimeoutException("main screen did not start")
+                        Thread.Sleep(100)
+                        mMain = SK5017.My.MyProject.Application.MainForm
+                    End While
+                    Wait()
+                End If
+                Return CType(mMain, SK5017.mFrmSK5017)
+            End SyncLock
+        End Get
+    End Property
+
+    ''' <summary>Runs f on the program's thread and returns its result.</summary>
+    Public Function Run(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(Main.Invoke(f), T)
+    End Function
+
+    Public Sub Run(ByVal a As Action)
+        Main.Invoke(a)
+    End Sub
+
+    ''' <summary>Starts a on the program's thread without waiting (for what opens a modal dialog).</summary>
+    Public Sub Post(ByVal a As Action)
+        Main.BeginInvoke(a)
+    End Sub
+
+    ''' <summary>Lets the program handle what is queued.</summary>
+    Public Sub Wait()
+        For i As Integer = 1 To 3
+            Thread.Sleep(50)
+            mMain.Invoke(New Action(AddressOf Application.DoEvents))
+        Next
+    End Sub
+
+    ''' <summary>Waits for an open form that matches, on top of the others.</summary>
+    Public Function WaitForm(ByVal match As Func(Of Form, Boolean), Optional ByVal seconds As Integer = 20) As Form
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do
+            Dim f As Form = Run(Function() Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso match(x)))
+            If f IsNot Nothing Then Return f
+            If Now > until Then Throw New TimeoutException("no such form opened")
+            Thread.Sleep(100)
+        Loop
+    End Function
+
+    Public Function WaitForm(Of T As Form)(Optional ByVal seconds As Integer = 20) As T
+        Return CType(WaitForm(Function(f) TypeOf f Is T, seconds), T)
+    End Function
+
+    ''' <summary>Waits until no form matches any more.</summary>
+    Public Sub WaitClosed(ByVal f As Form, Optional ByVal seconds As Integer = 20)
+        Dim until As Date = Now.AddSeconds(seconds)
+        While Run(Function() f.Visible AndAlso Not f.IsDisposed)
+            If Now > until Then Throw New TimeoutException(f.Name & " did not close")
+            Thread.Sleep(100)
+        End While
+        Wait()
+    End Sub
+
+    ''' <summary>The text of a message box (Mono draws it itself), or the form's controls' text.</summary>
+    Public Function MessageText(ByVal f As Form) As String
+        Return Run(Function()
+                       Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                       Return If(fi Is Nothing, f.Text, CStr(fi.GetValue(f)))
+                   End Function)
+    End Function
+
+    ''' <summary>Waits for a message box, returns its text and answers it with the given button.</summary>
+    Public Function AnswerMessage(Optional ByVal answer As DialogResult = DialogResult.OK) As String
+        Dim f As Form = WaitForm(Function(x) x.GetType().Name = "MessageBoxForm")
+        Dim text As String = MessageText(f)
+        Run(Sub()
+                f.DialogResult = answer
+                f.Close()
+            End Sub)
+        WaitClosed(f)
+        Return text
+    End Function
+
+    ''' <summary>Presses a key on the form (its KeyPreview and key handlers run as for the keyboard).</summary>
+    Public Sub Press(ByVal target As Form, ByVal key As Keys)
+        Run(Sub()
+                target.Activate()
+                SendKeys.SendWait(KeyText(key))
+            End Sub)
+        Wait()
+    End Sub
+
+    Private Function KeyText(ByVal key As Keys) As String
+        Dim code As Keys = key And Keys.KeyCode
+        Dim s As String
+        Select Case code
+            Case Keys.F1 To Keys.F12 : s = "{F" & (code - Keys.F1 + 1) & "}"
+            Case Keys.Enter : s = "{ENTER}"
+            Case Keys.Escape : s = "{ESC}"
+            Case Keys.Home : s = "{HOME}"
+            Case Else : s = ChrW(code).ToString()
+        End Select
+        If (key And Keys.Shift) = Keys.Shift Then s = "+" & s
+        Return s
+    End Function
+End Module
