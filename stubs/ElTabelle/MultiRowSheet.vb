@@ -355,29 +355,24 @@ Namespace GrapeCity.Win.ElTabelle
         ''' <summary>An edit: CellValueChanging, then (unless cancelled) the table, then CellValueChanged.</summary>
         Protected Overrides Sub OnCellValuePushed(ByVal e As DataGridViewCellValueEventArgs)
             MyBase.OnCellValuePushed(e)
-            Dbg("push " & e.RowIndex & "," & e.ColumnIndex & " " & CStr(e.Value) & " pushing=" & mPushing)
             If mPushing OrElse mSyncing Then Return
             Dim dc As DataColumn = FieldOf(e.ColumnIndex)
             If dc Is Nothing OrElse Not IsEditable(e.RowIndex, e.ColumnIndex) Then Return
             Dim text As String = If(e.Value Is Nothing, "", e.Value.ToString())
-            If text = CellText(e.RowIndex, e.ColumnIndex) Then Return
             Dim value As Object = text
             Dim ed As GridEditor = mTemplate.Columns(e.ColumnIndex).Cell.Editor
             If ed IsNot Nothing AndAlso Not ed.TryParse(text, value) Then
                 mLastEditCancelled = True
                 Return
             End If
+            If Object.Equals(value, mTable.Rows(e.RowIndex)(dc)) Then Return
             Dim pos As New MPosition(e.RowIndex, e.ColumnIndex)
             mPushing = True
             Try
                 Dim args As New MCellValueChangingEventArgs(pos, value)
                 RaiseEvent CellValueChanging(Me, args)
-                Dbg("after changing cancel=" & args.Cancel & " handle=" & IsHandleCreated)
                 If args.Cancel Then
                     mLastEditCancelled = True
-                    ' A message box shown by the handler can leave the base grid editing the refused
-                    ' text; drop it once the grid is done with this commit.
-                    If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf DropRefusedEdit))
                     InvalidateCell(e.ColumnIndex, e.RowIndex)
                     Return
                 End If
@@ -388,27 +383,7 @@ Namespace GrapeCity.Win.ElTabelle
             End Try
         End Sub
 
-        Private Sub DropRefusedEdit()
-            Dbg("drop " & IsCurrentCellInEditMode)
-            If Not IsCurrentCellInEditMode Then Return
-            mPushing = True
-            Try
-                CancelEdit()
-                EndEdit()
-            Finally
-                mPushing = False
-            End Try
-        End Sub
-
-        Friend Sub Dbg(ByVal s As String)
-            If Environment.GetEnvironmentVariable("ELT_DEBUG") = "2" Then Console.WriteLine("DBG " & s & " edit=" & IsCurrentCellInEditMode)
-        End Sub
-        Protected Overrides Sub OnCellEndEdit(ByVal e As DataGridViewCellEventArgs)
-            Dbg("endedit " & e.RowIndex & "," & e.ColumnIndex)
-            MyBase.OnCellEndEdit(e)
-        End Sub
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
-            Dbg("beginedit " & e.RowIndex & "," & e.ColumnIndex & Environment.StackTrace)
             If Not IsEditable(e.RowIndex, e.ColumnIndex) Then e.Cancel = True
             MyBase.OnCellBeginEdit(e)
         End Sub
@@ -436,7 +411,6 @@ Namespace GrapeCity.Win.ElTabelle
         Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
             MyBase.OnCurrentCellChanged(e)
             If Not mSyncing AndAlso CurrentCell IsNot Nothing Then mActive = New MPosition(CurrentCell.RowIndex, CurrentCell.ColumnIndex)
-            If Environment.GetEnvironmentVariable("ELT_DEBUG") = "1" AndAlso CurrentCell IsNot Nothing Then Console.WriteLine("CCC " & mSyncing & " " & CurrentCell.RowIndex & "," & CurrentCell.ColumnIndex & Environment.NewLine & Environment.StackTrace)
         End Sub
 
         Protected Overrides Sub OnCellClick(ByVal e As DataGridViewCellEventArgs)

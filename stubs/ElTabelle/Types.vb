@@ -208,9 +208,11 @@ Namespace GrapeCity.Win.ElTabelle
             End Get
         End Property
 
+        ''' <summary>The settings of row index. An index past Count is kept for when the rows exist
+        ''' (two screens colour head-office rows without checking Count).</summary>
         Default Public ReadOnly Property Item(ByVal index As Integer) As MRow
             Get
-                If index < 0 OrElse index >= Count Then Throw New ArgumentOutOfRangeException("index")
+                If index < 0 Then Throw New ArgumentOutOfRangeException("index")
                 Return Peek(index)
             End Get
         End Property
