@@ -19,10 +19,11 @@ Public Module Ui
                     t.IsBackground = True
                     t.Start()
                     Dim until As Date = Now.AddSeconds(60)
-                    While mMain Is Nothing OrElse Not mMain.IsHandleCreated OrElse Not mMain.Visible
+                    ' Shown ends by turning on the operator key (13).
+                    While mMain Is Nothing OrElse Not mMain.IsHandleCreated OrElse Not CType(mMain.Invoke(Function() CType(mMain, SK5017.mFrmSK5017).CntFP.mcntFPintF_FUNC(13)), Boolean)
                         If Now > until Then Throw New TimeoutException("main screen did not start")
                         Thread.Sleep(100)
-                        mMain = SK5017.My.MyProject.Application.MainForm
+                        mMain = Application.OpenForms.OfType(Of SK5017.mFrmSK5017)().FirstOrDefault()
                     End While
                     Wait()
                 End If
@@ -79,11 +80,10 @@ Public Module Ui
     End Sub
 
     ''' <summary>The text of a message box (Mono draws it itself), or the form's controls' text.</summary>
-    Public Function MessageText(ByVal f As Form) As String
-        Return Run(Function()
-                       Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                       Return If(fi Is Nothing, f.Text, CStr(fi.GetValue(f)))
-                   End Function)
+    Public Function MessageText(ByVal f As Form, Optional ByVal onProgram As Boolean = True) As String
+        Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If fi Is Nothing Then Return f.Text
+        Return If(onProgram, Run(Function() CStr(fi.GetValue(f))), CStr(fi.GetValue(f)))
     End Function
 
     ''' <summary>Waits for a message box, returns its text and answers it with the given button.</summary>
@@ -98,26 +98,43 @@ Public Module Ui
         Return text
     End Function
 
-    ''' <summary>Presses a key on the form (its KeyPreview and key handlers run as for the keyboard).</summary>
-    Public Sub Press(ByVal target As Form, ByVal key As Keys)
-        Run(Sub()
-                target.Activate()
-                SendKeys.SendWait(KeyText(key))
-            End Sub)
-        Wait()
+    ''' <summary>
+    ''' Presses a key (with Keys.Shift: Shift is held around it) on the focused control of a form,
+    ''' as the keyboard would: the control's key handling, the form's KeyPreview and key handlers.
+    ''' With wait False the key is only queued (for keys that open a modal screen).
+    ''' </summary>
+    Public Sub Press(ByVal target As Form, ByVal key As Keys, Optional ByVal wait As Boolean = True)
+        Dim a As New Action(Sub()
+                                Dim c As Control = target
+                                While TypeOf c Is ContainerControl AndAlso CType(c, ContainerControl).ActiveControl IsNot Nothing
+                                    c = CType(c, ContainerControl).ActiveControl
+                                End While
+                                Dim shift As Boolean = (key And Keys.Shift) = Keys.Shift
+                                If shift Then SendKey(c, &H100, Keys.ShiftKey)
+                                SendKey(c, &H100, key And Keys.KeyCode)
+                                SendKey(c, &H101, key And Keys.KeyCode)
+                                If shift Then SendKey(c, &H101, Keys.ShiftKey)
+                            End Sub)
+        If wait Then
+            Run(a)
+            Ui.Wait()
+        Else
+            Post(a)
+        End If
     End Sub
 
-    Private Function KeyText(ByVal key As Keys) As String
-        Dim code As Keys = key And Keys.KeyCode
-        Dim s As String
-        Select Case code
-            Case Keys.F1 To Keys.F12 : s = "{F" & (code - Keys.F1 + 1) & "}"
-            Case Keys.Enter : s = "{ENTER}"
-            Case Keys.Escape : s = "{ESC}"
-            Case Keys.Home : s = "{HOME}"
-            Case Else : s = ChrW(code).ToString()
-        End Select
-        If (key And Keys.Shift) = Keys.Shift Then s = "+" & s
-        Return s
-    End Function
+    Private Sub SendKey(ByVal c As Control, ByVal msg As Integer, ByVal key As Keys)
+        If c.IsDisposed Then Exit Sub
+        Dim m As Message = Message.Create(c.Handle, msg, New IntPtr(CInt(key)), IntPtr.Zero)
+        If msg = &H100 AndAlso c.PreProcessMessage(m) Then Exit Sub
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {m})
+    End Sub
+
+    ''' <summary>Puts the focus in a box and types text into it.</summary>
+    Public Sub Type(ByVal box As TextBox, ByVal text As String)
+        Run(Sub()
+                box.Focus()
+                box.Text = text
+            End Sub)
+    End Sub
 End Module
