@@ -68,10 +68,10 @@ Public Class Frm店間SKU移動表
     mintCol = 0
 
     mrs表9明細.Visible = False
-    If gudt項目Data(24).mintFlag <> 0 Then
+    If gudt項目Data(28).mintFlag <> 0 Then
       mrs表9明細.Visible = True
-      mrs表9明細.Top = gudt項目Data(24).mintPosY
-      mrs表9明細.Left = gudt項目Data(24).mintPosX
+      mrs表9明細.Top = gudt項目Data(28).mintPosY
+      mrs表9明細.Left = gudt項目Data(28).mintPosX
     End If
     mrs表9明細.CornerHeaders.SetColumnWidth(0, 100)
 

@@ -100,10 +100,10 @@ Public Class Frm店別SKU別売上在庫数
         End If
 
 
-        ' Code 99999 with unit 10 or 1 takes every group ticked on the store selection screen.
+        ' Code 99999 with unit 10 or 11 takes every group ticked on the store selection screen.
         ' Otherwise only the group of the store in txt店舗From is used, and CType throws if that
         ' text is not numeric.
-        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 1) Then
+        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
             For jj = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
                 If gFrm店舗選択.mudtGROUP_SET(jj).blnGSEL Then
                     If mintGroup Is Nothing Then

@@ -738,10 +738,6 @@ Public Class Frm店間移動表
                     intKosu = CDec(ddd("売" & strColor1)) + intCalc
 
                     ddd("売" & strColor1) = intKosu
-                    ' 前 takes the running sales figure here as a starting value. The stock pass
-                    ' below overwrites 前 and 後 wherever a stock row exists for that store and
-                    ' colour.
-                    ddd("前" & strColor1) = intKosu
                     ddd("出" & strColor1) = 0
                     ddd("入" & strColor1) = 0
                 End If

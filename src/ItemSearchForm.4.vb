@@ -379,9 +379,9 @@ Partial Public Class mFrmSK5017
             ' row.
             ReDim ProductObj.mudtSYOHN(-1)
         End If
-        ' This carries the part field's error state forward, so the next LostFocus is skipped
+        ' This carries the product field's error state forward, so the next LostFocus is skipped
         ' while that field is in error.
-        gblnChk_Cancel = txt品番From.NnsErrValue
+        gblnChk_Cancel = txt商品From.NnsErrValue
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
 

@@ -489,6 +489,7 @@ Partial Public Class mFrmSK5017
                 ' An empty To box is refilled with the initial value, and the range check below
                 ' still runs on it.
                 txt季節To.Text = CStr(gudt項目Data(5).mlngInitTo)
+                Me.lbl季節To.Text = fncKisetu_Nm_Get(CInt(Me.txt季節To.Text))
                 gblnErr_On = True
 
             Else
@@ -550,7 +551,7 @@ Partial Public Class mFrmSK5017
                         ByVal e As System.Windows.Forms.MouseEventArgs) _
               Handles lbl季節.MouseClick
 
-        If gudt項目Data(5).mintFlag = 10 And _
+        If gudt項目Data(5).mintFlag = 10 Or _
            gudt項目Data(5).mintFlag = 11 Then
             '複数選択
             Exit Sub

@@ -347,7 +347,7 @@ Partial Public Class mFrmSK5017
         ' A pending cancel or an error reported by the box skips the lookup entirely.
         If gblnChk_Cancel = False And Me.txtブランドFrom.NnsErrValue = False Then
             Me.lblブランドFrom.Text = fncmaker_Nm_Get(CInt(Val(Me.txtブランドFrom.Text)))
-            If Not Len(Me.lblブランドFrom.Text.Trim) = 0 And Me.lblブランドFrom.Text = Nothing Then
+            If Not Len(Me.txtブランドFrom.Text.Trim) = 0 And Me.lblブランドFrom.Text = Nothing Then
                 Beep()
                 Me.txtブランドFrom.Focus()
                 gblnErr_On = True

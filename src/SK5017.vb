@@ -845,7 +845,6 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
                         Sales = mFrm集計明細.gudtOutTable_1.Rows(intTNO).Item("TOT1_KOSU")
                         uri = CDec(dRow.Item("売" & ColNameSKU)) + Sales
                         dRow.Item("売" & ColNameSKU) = uri
-                        dRow.Item("在" & ColNameSKU) = uri
                         dRow.Item("Ｆ" & ColNameSKU) = 0
                     End If
                 End If
@@ -854,8 +853,8 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
             Next
 
             Pkeys(0) = mdtb明細.Columns("店舗")
-            ' 在 is overwritten with ZKOSU for every store shown. The column name is built the same
-            ' way as in subAddColumns.
+            ' 在 is set to ZKOSU for every store shown that has a stock row. The column name is
+            ' built the same way as in subAddColumns.
             For intCOL As Integer = 0 To mdtb商品在庫.Rows.Count - 1
                 objData(0) = CInt(mdtb商品在庫.Rows(intCOL).Item("TENPO"))
                 dRow = mdtb明細.Rows.Find(objData)
