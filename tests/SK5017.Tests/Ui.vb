@@ -60,7 +60,10 @@ Public Module Ui
         Do
             Dim f As Form = Run(Function() Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso match(x)))
             If f IsNot Nothing Then Return f
-            If Now > until Then Throw New TimeoutException("no such form opened")
+            If Now > until Then
+                Process.Start("import", "-window root /tmp/timeout.png").WaitForExit() 'DEBUG
+                Throw New TimeoutException("no such form opened; open: " & Run(Function() String.Join(",", Application.OpenForms.Cast(Of Form)().Select(Function(x) x.GetType().Name & "/" & x.Text & "/" & x.Visible))))
+            End If
             Thread.Sleep(100)
         Loop
     End Function
@@ -136,5 +139,100 @@ Public Module Ui
                 box.Focus()
                 box.Text = text
             End Sub)
+    End Sub
+End Module
+
+''' <summary>Mouse clicks and the search steps the result-screen tests share.</summary>
+Public Module Screens
+    ''' <summary>Clicks a control with the left button (its Click and MouseClick handlers run).</summary>
+    Public Sub Click(ByVal c As Control, Optional ByVal wait As Boolean = True)
+        Dim a As New Action(Sub()
+                                Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                For Each msg As Integer In {&H201, &H202}
+                                    wndProc.Invoke(c, New Object() {Message.Create(c.Handle, msg, New IntPtr(1), New IntPtr(5 << 16 Or 5))})
+                                Next
+                            End Sub)
+        If wait Then
+            Ui.Run(a)
+            Ui.Wait()
+        Else
+            Ui.Post(a)
+        End If
+    End Sub
+
+    ''' <summary>Chooses store groups in the store selection dialog (a click on the store label).</summary>
+    Public Sub ChooseGroups(ByVal ParamArray groups As Integer())
+        Click(Ui.Main.lbl店舗, False)
+        Dim d As Form = Ui.WaitForm(Of Frm店舗選択.mFrm店舗選択)()
+        Ui.Run(Sub()
+                   Dim lst As CheckedListBox = d.Controls.OfType(Of CheckedListBox)().First(Function(c) c.Name = "lstGroup")
+                   For i As Integer = 0 To lst.Items.Count - 1
+                       Dim item As String = lst.Items(i).ToString()
+                       lst.SetItemChecked(i, groups.Any(Function(g) item.StartsWith(g.ToString())))
+                   Next
+                   d.Controls.OfType(Of Button)().First(Function(c) c.Name = "btnOK").PerformClick()
+               End Sub)
+        Ui.WaitClosed(d)
+    End Sub
+
+    ''' <summary>Types brand and part number on the main screen, presses F12 and waits for the result screen.</summary>
+    Public Function Show(Of T As Form)(ByVal brand As String, ByVal part As String) As T
+        Dim m = Ui.Main
+        Ui.Type(m.txtブランドFrom, brand)
+        Ui.Press(m, Keys.Enter)
+        Ui.Type(m.txt品番From, part)
+        Ui.Press(m, Keys.Enter)
+        Ui.Press(m, Keys.F12, False)
+        Return Ui.WaitForm(Of T)(60)
+    End Function
+
+    ''' <summary>The rows a grid shows: store code, then each column's value.</summary>
+    Public Function Rows(ByVal grid As GrapeCity.Win.ElTabelle.MultiRowSheet) As DataTable
+        Dim until As Date = Now.AddSeconds(60)
+        Do
+            Dim t As DataTable = Ui.Run(Function() If(grid.DataSource Is Nothing OrElse Application.OpenForms.OfType(Of Frm集計明細.mFrm集計明細)().Any(Function(f) f.Visible),
+                                                    Nothing, CType(grid.DataSource, DataTable).Copy()))
+            If t IsNot Nothing Then Return t
+            If Now > until Then Throw New TimeoutException("grid not filled")
+            Threading.Thread.Sleep(100)
+        Loop
+    End Function
+End Module
+
+''' <summary>Grid work as a user does it: a click on a cell, typing a value into a cell.</summary>
+Public Module Grids
+    ''' <summary>Clicks a cell of a grid (its CellClick handlers run).</summary>
+    Public Sub ClickCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal col As Integer, Optional ByVal wait As Boolean = True)
+        Dim a As New Action(Sub()
+                                Dim r As Drawing.Rectangle = grid.GetCellDisplayRectangle(col, row, False)
+                                Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                Dim xy As New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2))
+                                For Each msg As Integer In {&H201, &H202}
+                                    wndProc.Invoke(grid, New Object() {Message.Create(grid.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), xy)})
+                                Next
+                            End Sub)
+        If wait Then
+            Ui.Run(a)
+            Ui.Wait()
+        Else
+            Ui.Post(a)
+        End If
+    End Sub
+
+    ''' <summary>Types a value into a cell and leaves it (the grid's edit checks run).</summary>
+    Public Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal col As Integer, ByVal value As String, Optional ByVal wait As Boolean = True)
+        Dim a As New Action(Sub()
+                                grid.Focus()
+                                grid.CurrentCell = grid(col, row)
+                                grid.BeginEdit(True)
+                                grid.EditingControl.Text = value
+                                grid.EndEdit()
+                            End Sub)
+        If wait Then
+            Ui.Run(a)
+            Ui.Wait()
+        Else
+            Ui.Post(a)
+        End If
     End Sub
 End Module
