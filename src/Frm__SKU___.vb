@@ -425,7 +425,7 @@ Public Class Frm店間SKU移動表
 
       Case 11   '印字
         ' Shell waits until the print program exits before the form continues.
-        Shell(Application.StartupPath & "\" & "SK5009.exe", AppWinStyle.NormalFocus, True)
+        Shell(IO.Path.Combine(Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True)
     End Select
     mrs表9明細.Focus()
     Cursor.Current = Cursors.Default

@@ -410,7 +410,7 @@ Public Class Frm店間移動表
             Case 11
                 ' The last argument makes Shell wait until the program exits, so this screen is
                 ' blocked meanwhile.
-                Shell(Application.StartupPath & "\SK5009.exe", AppWinStyle.NormalFocus, True)
+                Shell(IO.Path.Combine(Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True)
         End Select
 
         mrs表5明細.Focus()

@@ -456,7 +456,7 @@ NEXT_TENPO:
             Case 11
                 ' With the wait argument True, this form blocks until SK5009.exe, from the
                 ' program's own folder, exits.
-                Shell(System.Windows.Forms.Application.StartupPath & "\SK5009.exe", AppWinStyle.NormalFocus, True)
+                Shell(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True)
 
         End Select
         mrs表4明細.Focus()

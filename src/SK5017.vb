@@ -466,7 +466,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
                 End If
             Case 11
                 ' With Wait = True and Timeout = -1, Shell blocks this screen until SK5009 exits.
-                Shell(Application.StartupPath & "\SK5009.exe", AppWinStyle.NormalFocus, True, -1)
+                Shell(IO.Path.Combine(Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True, -1)
 
         End Select
 

@@ -236,3 +236,18 @@ Public Module Grids
         End If
     End Sub
 End Module
+
+''' <summary>Reads the database through the program's own open connection, on its thread.</summary>
+Public Module Db
+    Public Function Table(ByVal sql As String) As DataTable
+        Return Ui.Run(Function()
+                          Dim t As New DataTable
+                          Call New System.Data.OracleClient.OracleDataAdapter(New System.Data.OracleClient.OracleCommand(sql, SK5017.gobjCommDB.mcnnMate)).Fill(t)
+                          Return t
+                      End Function)
+    End Function
+
+    Public Function Scalar(ByVal sql As String) As Integer
+        Return CInt(Table(sql).Rows(0)(0))
+    End Function
+End Module

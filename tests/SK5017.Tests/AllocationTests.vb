@@ -1,0 +1,123 @@
+Imports SK5017
+
+''' <summary>Head-office stock follow (allocation), transfers between stores and their records.</summary>
+<Collection("program")>
+Public Class AllocationTests
+
+    Private Shared Function Open(Of T As Form)(ByVal key As Keys, ByVal part As String) As T
+        Screens.ChooseGroups(1)
+        Dim f As Form
+        If part = "A100" Then
+            f = Screens.Show(Of Frm店別色別売上在庫数)("10", part)
+            Screens.Rows(CType(f, Frm店別色別売上在庫数).mrs表3明細)
+        Else
+            f = Screens.Show(Of Frm店別SKU別売上在庫数)("10", part)
+            Screens.Rows(CType(f, Frm店別SKU別売上在庫数).mrs表7明細)
+        End If
+        Ui.Press(f, key, False)
+        Return Ui.WaitForm(Of T)(60)
+    End Function
+
+    ''' <summary>Closes the screen and the result screen under it.</summary>
+    Private Shared Sub CloseAll(ByVal f As Form)
+        For Each s In {f, Ui.WaitForm(Function(x) TypeOf x Is Frm店別色別売上在庫数 OrElse TypeOf x Is Frm店別SKU別売上在庫数)}
+            Ui.Press(s, Keys.F1)
+            Ui.WaitClosed(s)
+        Next
+    End Sub
+
+    Private Shared Function Allocations(ByVal fromDenp As Integer) As String
+        Return String.Join(" ", Db.Table("SELECT DENP, TENPO, OUTTENPO, COLONO, JAN, KOSU FROM BUNPAI WHERE BFLAG = 3 AND DENP >= " & fromDenp & " ORDER BY DENP").Rows.Cast(Of DataRow)().
+                           Select(Function(r) String.Join("/", r.ItemArray)))
+    End Function
+
+    <Fact>
+    Public Sub Follow_RefusesMoreThanHeadOfficeStock_ShowsFreeStock_F3Clears()
+        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100")
+        Dim grid = f.mrs表4明細
+        Screens.Rows(grid)
+        Grids.EditCell(grid, 2, 2, "31", False)
+        Assert.Equal("本部在庫数オーバー", Ui.AnswerMessage())
+        Assert.Equal("0", ResultScreenTests.Figures(Screens.Rows(grid), "Ｆ0001")(11))
+        Grids.EditCell(grid, 2, 2, "5")
+        Dim t = ResultScreenTests.Figures(Screens.Rows(grid), "Ｆ0001")
+        Assert.Equal({"25", "5", "5", "0"}, {t(0), t(1), t(11), t(12)})
+        Ui.Press(f, Keys.F3)
+        Assert.Equal("0", ResultScreenTests.Figures(Screens.Rows(grid), "Ｆ0001")(11))
+        CloseAll(f)
+    End Sub
+
+    <Fact>
+    Public Sub Follow_F12WritesAllocations_ThenChangesAndDeletesThem()
+        Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
+        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100")
+        Dim grid = f.mrs表4明細
+        Screens.Rows(grid)
+        Grids.EditCell(grid, 2, 2, "5")
+        Grids.EditCell(grid, 3, 5, "2")
+        Ui.Press(f, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        Assert.Equal("更新が完了しました。2件", Ui.Run(Function() f.CntFP.mcntFPstrMsg))
+        Assert.Equal(serial & "/1/11/1/4900000000011/5 " & serial + 1 & "/1/12/2/4900000000028/2", Allocations(serial))
+        Assert.Equal(serial + 2, Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1"))
+
+        Grids.EditCell(grid, 2, 2, "3")
+        Grids.EditCell(grid, 3, 5, "0")
+        Ui.Press(f, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        Assert.Equal(serial & "/1/11/1/4900000000011/3", Allocations(serial))
+        Assert.Equal(serial + 2, Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1"))
+        CloseAll(f)
+    End Sub
+
+    <Fact>
+    Public Sub Transfer_DialogMovesStock_RefusesOverStock_EditMovesTheChange_F12WritesRecords()
+        Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
+        Dim f = Open(Of Frm店間移動表)(Keys.F11, "A100")
+        Dim grid = f.mrs表5明細
+        ' Store 11 sold colour 2 but has none in stock: no stock before the move, so no source.
+        Assert.Equal("1/0", ResultScreenTests.Figures(Screens.Rows(grid), "売0002", "前0002")(11))
+        Grids.ClickCell(grid, 2, 7)
+        Assert.False(Ui.Run(Function() Application.OpenForms.OfType(Of Frm移動先設定)().Any(Function(x) x.Visible)))
+
+        For Each quantity In {"5", "3"}
+            Grids.ClickCell(grid, 1, 2, False)
+            Dim d = Ui.WaitForm(Of Frm移動先設定)()
+            Assert.Equal({"11", "12"}, Ui.Run(Function() d.dgv移動先店舗.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(1).Value.ToString()).ToArray()))
+            Grids.EditCell(d.dgv移動先店舗, 0, 2, "31", False)
+            Assert.Equal("在庫数オーバー", Ui.AnswerMessage())
+            Grids.EditCell(d.dgv移動先店舗, 0, 2, quantity)
+            Ui.Press(d, Keys.F12)
+            Ui.WaitClosed(d)
+        Next
+        Dim t = ResultScreenTests.Figures(Screens.Rows(grid), "前0001", "出0001", "入0001", "後0001")
+        Assert.Equal("35/3/3/35", t(0))
+        Assert.Equal("30/3/0/27", t(1))
+        Assert.Equal("5/0/3/8", t(11))
+
+        Ui.Press(f, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        Assert.Equal(serial & "/1/11/1/4900000000011/3", String.Join(" ", Db.Table("SELECT DENP, TENPO, OUTTENPO, COLONO, JAN, KOSU FROM BUNPAI WHERE BFLAG = 4 AND DENP >= " & serial).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("/", r.ItemArray))))
+        CloseAll(f)
+    End Sub
+
+    <Fact>
+    Public Sub SkuFollowAndTransfer_ShowStockNotSales_F11OnFollowStartsSlipPrint()
+        Dim log As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SK5009.log")
+        If IO.File.Exists(log) Then IO.File.Delete(log)
+        Dim f = Open(Of Frm本部SKU在庫ﾌｫﾛｰ表)(Keys.F10, "B200")
+        ' Store 12 sold 5 of white M and has none: its stock stays 0, TTL stock is the stock rows'.
+        Dim t = ResultScreenTests.Figures(Screens.Rows(f.mrs表8明細), "売00010002", "在00010002")
+        Assert.Equal("5/0", t(12))
+        Assert.Equal("5/8", t(0))
+        Ui.Press(f, Keys.F11)
+        Assert.Contains("SK5009", IO.File.ReadAllText(log))
+        Ui.Press(f, Keys.F1)
+        Ui.WaitClosed(f)
+        Dim s = Ui.WaitForm(Of Frm店別SKU別売上在庫数)()
+        Ui.Press(s, Keys.F11, False)
+        Dim g = Ui.WaitForm(Of Frm店間SKU移動表)(60)
+        Assert.Equal("5/0", ResultScreenTests.Figures(Screens.Rows(g.mrs表9明細), "売00010002", "前00010002")(12))
+        CloseAll(g)
+    End Sub
+End Class
