@@ -43,6 +43,8 @@ Namespace NnsTextBox
         Private mMsg As String = ""
         Private mOnlyChar As String = ""
         Private mblnMouseSel As Boolean     'クリックで入った時、MouseUp で全選択し直す
+        Private mhndNewFocus As IntPtr
+        Private Shared sBackTo As NnsTextBox    '入力を失ったばかりの箱（そのメッセージ処理の間）
 
 #Region "プロパティ"
         Public Property NnsMode() As USE_MODE
@@ -264,15 +266,44 @@ Namespace NnsTextBox
             MyBase.OnMouseUp(e)
         End Sub
 
+        ''' <summary>
+        ''' 入力中の箱が使用不可になった時は .NET Framework と同じく次のコントロールへ移る
+        ''' （Mono はフォーカスを使用不可の箱に残し、キー入力が届かなくなる）。
+        ''' </summary>
+        Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
+            MyBase.OnEnabledChanged(e)
+            If Not Enabled AndAlso ContainsFocus Then
+                Dim c As Control = TryCast(GetContainerControl(), Control)
+                If c IsNot Nothing Then c.SelectNextControl(Me, True, True, True, True)
+            End If
+        End Sub
+
         Protected Overrides Sub OnLeave(ByVal e As EventArgs)
             sub範囲Chk()
             MyBase.OnLeave(e)
         End Sub
 
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            If m.Msg = &H8 Then mhndNewFocus = m.WParam     'WM_KILLFOCUS：次に入力を受けるウィンドウ
+            MyBase.WndProc(m)
+        End Sub
+
         Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
             mblnMouseSel = False
             sub範囲Chk()
+            If sBackTo IsNot Nothing AndAlso sBackTo IsNot Me AndAlso sBackTo.IsHandleCreated AndAlso sBackTo.Handle = mhndNewFocus Then
+                ' 直前に入力を失った箱の LostFocus 処理が Focus() で入力を戻した（エラーの箱に留まる）。
+                ' Windows では入力はその箱から出ないが、Mono は一度この箱へ移してから戻すので、
+                ' 通り過ぎただけのこの箱の LostFocus 処理は起こさない。
+                Exit Sub
+            End If
+            sBackTo = Me
             MyBase.OnLostFocus(e)
+            BeginInvoke(New MethodInvoker(AddressOf subBackTo_Clear))
+        End Sub
+
+        Private Sub subBackTo_Clear()
+            If sBackTo Is Me Then sBackTo = Nothing
         End Sub
 
         ''' <summary>数値が Min～Max（Max > 0 の時）の外なら NnsErrValue = True</summary>
