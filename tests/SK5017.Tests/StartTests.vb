@@ -19,6 +19,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub OperatorMissingFromTheMaster_ShowsOperatorNotRegistered()
+        Assert.Equal("99|担当者未登録", ChildProcess.RunScenario(AddressOf HeaderOperator,
+            Sub(dir) ChildProcess.SetXmlField(dir, "INI/初期設定.xml", "Xml担当者", 0, "99")))
+    End Sub
+
+    Public Shared Function HeaderOperator() As String
+        Dim f As mFrmSK5017 = Ui.Main
+        Return Ui.Run(Function() f.CntHP.mcntHP_NAME(8) & "|" & f.CntHP.mcntHP_NAME(9))
+    End Function
+
+    <Fact>
     Public Sub MissingSettingsFile_EndsTheProgramWithItsMessage()
         Dim output As String = ChildProcess.RunWithout("INI/初期設定.xml")
         Assert.Contains("プログラム開始できませんでした", output)

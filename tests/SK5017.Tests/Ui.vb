@@ -61,7 +61,6 @@ Public Module Ui
             Dim f As Form = Run(Function() Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso match(x)))
             If f IsNot Nothing Then Return f
             If Now > until Then
-                Process.Start("import", "-window root /tmp/timeout.png").WaitForExit() 'DEBUG
                 Throw New TimeoutException("no such form opened; open: " & Run(Function() String.Join(",", Application.OpenForms.Cast(Of Form)().Select(Function(x) x.GetType().Name & "/" & x.Text & "/" & x.Visible))))
             End If
             Thread.Sleep(100)
