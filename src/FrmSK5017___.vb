@@ -11,9 +11,9 @@ Public Class FrmSK5017_設定
         '初期化処理
         Me.CntHP.mcntHP_Init()
         Me.CntFP.mcntFP_Init()
-        Me.CntHP.mcntHP_NAME(0) = (PrintRangeFormObj.CntHP.mcntHP_NAME(0) & "　設定")
+        Me.CntHP.mcntHP_NAME(0) = (mFrmSK5017.CntHP.mcntHP_NAME(0) & "　設定")
         For i = 1 To 9
-            Me.CntHP.mcntHP_NAME(i) = (PrintRangeFormObj.CntHP.mcntHP_NAME(i))
+            Me.CntHP.mcntHP_NAME(i) = (mFrmSK5017.CntHP.mcntHP_NAME(i))
         Next i
         Me.CntHP.mcntHP_Disp()
         Me.CntFP.mcntFPintF_FUNC(0) = True

@@ -117,6 +117,11 @@ Public Module Ui
                                 SendKey(c, &H101, key And Keys.KeyCode)
                                 If shift Then SendKey(c, &H101, Keys.ShiftKey)
                             End Sub)
+        Act(a, wait)
+    End Sub
+
+    ''' <summary>Runs a on the program's thread and lets it settle, or with wait False only queues it.</summary>
+    Public Sub Act(ByVal a As Action, ByVal wait As Boolean)
         If wait Then
             Run(a)
             Ui.Wait()
@@ -129,6 +134,11 @@ Public Module Ui
         If c.IsDisposed Then Exit Sub
         Dim m As Message = Message.Create(c.Handle, msg, New IntPtr(CInt(key)), IntPtr.Zero)
         If msg = &H100 AndAlso c.PreProcessMessage(m) Then Exit Sub
+        Send(c, m)
+    End Sub
+
+    ''' <summary>Hands a window message to a control as Windows would deliver it.</summary>
+    Public Sub Send(ByVal c As Control, ByVal m As Message)
         GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {m})
     End Sub
 
@@ -146,17 +156,11 @@ Public Module Screens
     ''' <summary>Clicks a control with the left button (its Click and MouseClick handlers run).</summary>
     Public Sub Click(ByVal c As Control, Optional ByVal wait As Boolean = True)
         Dim a As New Action(Sub()
-                                Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                 For Each msg As Integer In {&H201, &H202}
-                                    wndProc.Invoke(c, New Object() {Message.Create(c.Handle, msg, New IntPtr(1), New IntPtr(5 << 16 Or 5))})
+                                    Ui.Send(c, Message.Create(c.Handle, msg, New IntPtr(1), New IntPtr(5 << 16 Or 5)))
                                 Next
                             End Sub)
-        If wait Then
-            Ui.Run(a)
-            Ui.Wait()
-        Else
-            Ui.Post(a)
-        End If
+        Ui.Act(a, wait)
     End Sub
 
     ''' <summary>Chooses store groups in the store selection dialog (a click on the store label).</summary>
@@ -204,18 +208,12 @@ Public Module Grids
     Public Sub ClickCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal col As Integer, Optional ByVal wait As Boolean = True)
         Dim a As New Action(Sub()
                                 Dim r As Drawing.Rectangle = grid.GetCellDisplayRectangle(col, row, False)
-                                Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                 Dim xy As New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2))
                                 For Each msg As Integer In {&H201, &H202}
-                                    wndProc.Invoke(grid, New Object() {Message.Create(grid.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), xy)})
+                                    Ui.Send(grid, Message.Create(grid.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), xy))
                                 Next
                             End Sub)
-        If wait Then
-            Ui.Run(a)
-            Ui.Wait()
-        Else
-            Ui.Post(a)
-        End If
+        Ui.Act(a, wait)
     End Sub
 
     ''' <summary>Types a value into a cell and leaves it (the grid's edit checks run).</summary>
@@ -227,12 +225,7 @@ Public Module Grids
                                 grid.EditingControl.Text = value
                                 grid.EndEdit()
                             End Sub)
-        If wait Then
-            Ui.Run(a)
-            Ui.Wait()
-        Else
-            Ui.Post(a)
-        End If
+        Ui.Act(a, wait)
     End Sub
 End Module
 
