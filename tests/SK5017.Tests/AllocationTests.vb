@@ -102,7 +102,7 @@ Public Class AllocationTests
     End Sub
 
     <Fact>
-    Public Sub SkuFollowAndTransfer_ShowStockNotSales_F11OnFollowStartsSlipPrint()
+    Public Sub SkuFollowAndTransfer_ShowStockNotSales_WriteRecordsPerSize_F11OnFollowStartsSlipPrint()
         Dim log As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SK5009.log")
         If IO.File.Exists(log) Then IO.File.Delete(log)
         Dim f = Open(Of Frm本部SKU在庫ﾌｫﾛｰ表)(Keys.F10, "B200")
@@ -112,12 +112,27 @@ Public Class AllocationTests
         Assert.Equal("5/8", t(0))
         Ui.Press(f, Keys.F11)
         Assert.Contains("SK5009", IO.File.ReadAllText(log))
+        Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
+        Grids.EditCell(f.mrs表8明細, 2, 2, "2")
+        Ui.Press(f, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        Assert.Equal(serial & "/1/11/1/4900000000103/2", Allocations(serial))
         Ui.Press(f, Keys.F1)
         Ui.WaitClosed(f)
+
         Dim s = Ui.WaitForm(Of Frm店別SKU別売上在庫数)()
         Ui.Press(s, Keys.F11, False)
         Dim g = Ui.WaitForm(Of Frm店間SKU移動表)(60)
         Assert.Equal("5/0", ResultScreenTests.Figures(Screens.Rows(g.mrs表9明細), "売00010002", "前00010002")(12))
+        Grids.ClickCell(g.mrs表9明細, 1, 2, False)
+        Dim d = Ui.WaitForm(Of Frm移動先設定)()
+        Grids.EditCell(d.dgv移動先店舗, 1, 2, "4")
+        Ui.Press(d, Keys.F12)
+        Ui.WaitClosed(d)
+        Assert.Equal("10/4/0/6 0/0/4/4", String.Join(" ", {1, 12}.Select(Function(k) ResultScreenTests.Figures(Screens.Rows(g.mrs表9明細), "前00010001", "出00010001", "入00010001", "後00010001")(k))))
+        Ui.Press(g, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        Assert.Equal("1/12/1/1/4900000000103/4", String.Join(" ", Db.Table("SELECT TENPO, OUTTENPO, COLONO, SIZENO, JAN, KOSU FROM BUNPAI WHERE BFLAG = 4 AND SIZENO = 1 AND DENP >= " & serial).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("/", r.ItemArray))))
         CloseAll(g)
     End Sub
 End Class
