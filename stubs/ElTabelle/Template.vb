@@ -139,9 +139,9 @@ Namespace GrapeCity.Win.ElTabelle
         End Sub
     End Class
 
-    ''' <summary>Header cells by (column, row) or by rectangle.</summary>
-    Public Class ColumnHeaderCollection
-        Private ReadOnly mTemplate As Template
+    ''' <summary>The template's columns, seen from its headers or its cells: one column count.</summary>
+    Public MustInherit Class TemplateColumns
+        Protected ReadOnly mTemplate As Template
 
         Friend Sub New(ByVal template As Template)
             mTemplate = template
@@ -155,6 +155,15 @@ Namespace GrapeCity.Win.ElTabelle
                 mTemplate.ColumnCount = value
             End Set
         End Property
+    End Class
+
+    ''' <summary>Header cells by (column, row) or by rectangle.</summary>
+    Public Class ColumnHeaderCollection
+        Inherits TemplateColumns
+
+        Friend Sub New(ByVal template As Template)
+            MyBase.New(template)
+        End Sub
 
         ''' <summary>A cell inside a merged range answers for the whole range.</summary>
         Default Public ReadOnly Property Item(ByVal column As Integer, ByVal row As Integer) As HeaderRange
@@ -236,20 +245,11 @@ Namespace GrapeCity.Win.ElTabelle
 
     ''' <summary>Data cells of the template by (column, row) or by rectangle; row is always 0 here.</summary>
     Public Class CellCollection
-        Private ReadOnly mTemplate As Template
+        Inherits TemplateColumns
 
         Friend Sub New(ByVal template As Template)
-            mTemplate = template
+            MyBase.New(template)
         End Sub
-
-        Public Property MaxColumns() As Integer
-            Get
-                Return mTemplate.ColumnCount
-            End Get
-            Set(ByVal value As Integer)
-                mTemplate.ColumnCount = value
-            End Set
-        End Property
 
         Default Public ReadOnly Property Item(ByVal column As Integer, ByVal row As Integer) As CellRange
             Get

@@ -128,12 +128,12 @@ Namespace GrapeCity.Win.ElTabelle
         End Property
     End Class
 
-    ''' <summary>Raised after an edited value went into the table.</summary>
-    Public Class MCellValueChangedEventArgs
+    ''' <summary>An event about one cell of the sheet.</summary>
+    Public MustInherit Class MPositionEventArgs
         Inherits EventArgs
         Private ReadOnly mPosition As MPosition
 
-        Public Sub New(ByVal position As MPosition)
+        Protected Sub New(ByVal position As MPosition)
             mPosition = position
         End Sub
 
@@ -144,20 +144,22 @@ Namespace GrapeCity.Win.ElTabelle
         End Property
     End Class
 
-    ''' <summary>Raised by a click on a cell, after the active cell moved there.</summary>
-    Public Class MClickEventArgs
-        Inherits EventArgs
-        Private ReadOnly mPosition As MPosition
+    ''' <summary>Raised after an edited value went into the table.</summary>
+    Public Class MCellValueChangedEventArgs
+        Inherits MPositionEventArgs
 
         Public Sub New(ByVal position As MPosition)
-            mPosition = position
+            MyBase.New(position)
         End Sub
+    End Class
 
-        Public ReadOnly Property Position() As MPosition
-            Get
-                Return mPosition
-            End Get
-        End Property
+    ''' <summary>Raised by a click on a cell, after the active cell moved there.</summary>
+    Public Class MClickEventArgs
+        Inherits MPositionEventArgs
+
+        Public Sub New(ByVal position As MPosition)
+            MyBase.New(position)
+        End Sub
     End Class
 
     ''' <summary>One row of the sheet: its colour and whether it may be edited.</summary>
