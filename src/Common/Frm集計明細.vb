@@ -79,7 +79,7 @@ Namespace Frm集計明細
             If gobjCommDB.FncGET_MSG(37, 37) Then lblMsg.Text = gobjCommDB.mstrMsg_1
             Application.DoEvents()
             sub集計()
-            Me.Close()
+            Me.DialogResult = DialogResult.OK
         End Sub
 
         ''' <summary>Sums KOSU into gudtOutTable_1 (GDATE, GTENPO, GSYOHN, TOT1_KOSU), one store and product's rows together.</summary>
