@@ -47,6 +47,7 @@ Partial Class FrmSK5017_設定
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(800, 573)
         Me.ControlBox = False
+        Me.KeyPreview = True
         Me.Controls.Add(Me.CntFP)
         Me.Controls.Add(Me.CntHP)
         Me.MaximizeBox = False

@@ -247,7 +247,8 @@ Public Class Frm店間SKU移動表
     CntFP.cntsubFP_Disp(1)
 
     'データ検索
-    Call fnc明細集計()
+    ' With no data the form has closed itself.
+    If fnc明細集計() = False Then Exit Sub
 
     mrs表9明細.MRows(0).BackColor = gColBTTL
     ' Highlights the rows Load recorded for stores with 部課CD 1.
@@ -403,13 +404,16 @@ Public Class Frm店間SKU移動表
             Next
 
             ' Zero-quantity rows are dropped only after the write loop, so their deletes run
-            ' first. Walking backwards keeps the remaining indexes valid.
-            For ii = mobj移動先設定.gdtb移動.Rows.Count - 1 To 0 Step -1
-              If CInt(mobj移動先設定.gdtb移動.Rows(ii).Item("移動入")) = 0 Then
-                dr = mobj移動先設定.gdtb移動.Rows(ii)
-                mobj移動先設定.gdtb移動.Rows.Remove(dr)
-              End If
-            Next
+            ' first, and only when the last write succeeded: after an early stop they stay for the
+            ' next run. Walking backwards keeps the remaining indexes valid.
+            If ret Then
+              For ii = mobj移動先設定.gdtb移動.Rows.Count - 1 To 0 Step -1
+                If CInt(mobj移動先設定.gdtb移動.Rows(ii).Item("移動入")) = 0 Then
+                  dr = mobj移動先設定.gdtb移動.Rows(ii)
+                  mobj移動先設定.gdtb移動.Rows.Remove(dr)
+                End If
+              Next
+            End If
             ' ret holds the result of the last write. The message reports how many transfer rows
             ' remain.
             If ret Then

@@ -225,7 +225,8 @@ Public Class Frm店別SKU別売上在庫数
 
         CntFP.cntsubFP_Disp(1)
 
-        fnc明細集計()
+        ' With no data the form has closed itself.
+        If fnc明細集計() = False Then Exit Sub
 
 
         mrs表7明細.MRows(0).BackColor = gColBTTL
@@ -295,6 +296,7 @@ Public Class Frm店別SKU別売上在庫数
                 Dim objFrm本部ｽｸﾗﾑﾌｫﾛｰ表 As New Frm本部SKU在庫ﾌｫﾛｰ表
                 objFrm本部ｽｸﾗﾑﾌｫﾛｰ表.ProSelRow = SelRow
                 objFrm本部ｽｸﾗﾑﾌｫﾛｰ表.ShowDialog()
+                objFrm本部ｽｸﾗﾑﾌｫﾛｰ表.Dispose()
                 objFrm本部ｽｸﾗﾑﾌｫﾛｰ表 = Nothing
                 '*******************************************************************
 
@@ -313,6 +315,7 @@ Public Class Frm店別SKU別売上在庫数
                 Dim objFrm店間スクラム移動表 As New Frm店間SKU移動表
                 objFrm店間スクラム移動表.ProSelRow = SelRow
                 objFrm店間スクラム移動表.ShowDialog()
+                objFrm店間スクラム移動表.Dispose()
                 objFrm店間スクラム移動表 = Nothing
                 '*******************************************************************
 
@@ -626,7 +629,8 @@ Public Class Frm店別SKU別売上在庫数
                     i店舗 = CInt(.gudtOutTable_1.Rows(ii).Item("GTENPO"))
                     objKey(0) = i店舗
                     dr = mdtb明細.Rows.Find(objKey)
-                    If dr IsNot Nothing Then
+                    ' Sales dated before the product's mintSSDATE are not counted, as in TTL.
+                    If dr IsNot Nothing AndAlso CInt(.gudtOutTable_1.Rows(ii).Item("GDATE")) >= ProductObj.mudtSYOHN(0).mintSSDATE Then
                         strColumnName = "売" & strField
                         decData = CType(.gudtOutTable_1.Rows(ii).Item("TOT1_KOSU"), Decimal)
                         decValue = CType(dr.Item(strColumnName), Decimal) + decData
@@ -667,7 +671,7 @@ Public Class Frm店別SKU別売上在庫数
         Next
 
         mrs表7明細.DataSource = mdtb明細
-        If mrs表7明細.MRows.Count > 0 Then
+        If mrs表7明細.MRows.Count > 1 Then
             ' The cursor starts on the first store row, below TTL.
             mrs表7明細.ActivePosition = New GrapeCity.Win.ElTabelle.MPosition(1, 0, 0)
         End If

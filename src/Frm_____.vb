@@ -217,7 +217,8 @@ Public Class Frm店間移動表
 
 #Region "Frm店別色別売上在庫数_Load_データ取得"
 
-        fnc明細集計()
+        ' With no data the form has closed itself.
+        If fnc明細集計() = False Then Exit Sub
 
 #End Region
 
@@ -333,7 +334,8 @@ Public Class Frm店間移動表
                                         CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
                                         CntFP.cntsubFP_Disp(5)
                                         ' A failure stops the loop. Later rows are not sent, and
-                                        ' tUndo stays False, so the count message is not shown.
+                                        ' tUndo stays False, so no row is dropped below and the
+                                        ' count message is not shown.
                                         Exit For
                                     End If
                                 End If
@@ -379,16 +381,19 @@ Public Class Frm店間移動表
                             End If
                         Next
 
-                        ' This runs even after an early stop. Zero-quantity rows are dropped, so
-                        ' the rows left are the transfers still in effect.
-                        With mobj移動先設定.gdtb移動
-                            For kk As Integer = .Rows.Count - 1 To 0 Step -1
-                                If CInt(.Rows(kk)("移動入")) = 0 Then
-                                    drDEL = .Rows(kk)
-                                    .Rows.Remove(drDEL)
-                                End If
-                            Next
-                        End With
+                        ' Zero-quantity rows are dropped only when the last write succeeded, so
+                        ' the rows left are the transfers still in effect. After an early stop they
+                        ' stay, and the next F12 deletes their saved records.
+                        If tUndo = True Then
+                            With mobj移動先設定.gdtb移動
+                                For kk As Integer = .Rows.Count - 1 To 0 Step -1
+                                    If CInt(.Rows(kk)("移動入")) = 0 Then
+                                        drDEL = .Rows(kk)
+                                        .Rows.Remove(drDEL)
+                                    End If
+                                Next
+                            End With
+                        End If
 
                         ' With no transfer rows, tUndo keeps its initial False and no message
                         ' appears.
@@ -752,15 +757,15 @@ Public Class Frm店間移動表
         keyColumn(0) = mdtb明細.Columns("店舗")
 
         ' Every colour reaching this point was registered in mdtbTTL, so its columns exist. When a
-        ' colour has several sizes, the last stock row read is kept rather than summed.
+        ' colour has several sizes, their stock rows are summed.
         For ii = 0 To mdtb商品在庫.Rows.Count - 1
             keyInput(0) = CInt(mdtb商品在庫.Rows(ii)("TENPO"))
             ddd = mdtb明細.Rows.Find(keyInput)
 
             If ddd Is Nothing = False Then
                 strColor1 = Format(mdtb商品在庫.Rows(ii)("COLONO"), "0000")
-                ddd("前" & strColor1) = CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
-                ddd("後" & strColor1) = CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
+                ddd("前" & strColor1) = CDec(ddd("前" & strColor1)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
+                ddd("後" & strColor1) = CDec(ddd("後" & strColor1)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
             End If
 
         Next
@@ -985,7 +990,7 @@ Public Class Frm店間移動表
         mobj移動先設定.lbl移動元店舗名.Text = mdtb明細.Rows(lngRow)(1).ToString()
         mobj移動先設定.txt移動元在庫.Text = Format(CDec(mdtb明細.Rows(lngRow)(lngColumn + 1)), "#0")
 
-        mobj移動先設定.lblカラー.Text = mrs表5明細.ColumnHeaders(lngColumn + 2, 0).Caption
+        mobj移動先設定.lblカラー.Text = mrs表5明細.ColumnHeaders(lngColumn - 2, 0).Caption
         mobj移動先設定.lblサイズ.Text = Nothing
 
         ' Each existing transfer from this source for this colour has its 移動入 copied into 変更前

@@ -19,7 +19,7 @@ Public Class Frm本部在庫ﾌｫﾛｰ表
     Dim mobjEditor As GridEditor
     Dim mdtb店舗 As New DataTable
     Dim mintJigyobu() As Integer
-    Dim mintJLine() As Integer
+    Dim mintJLine() As Integer = {}
     Dim mintGroup() As Integer
     Dim mblnCheckCancel As Boolean = False
     Dim mdtb商品在庫 As New DataTable
@@ -238,7 +238,8 @@ NEXT_TENPO:
 
         CntFP.cntsubFP_Disp(1)              'ファンクション画面表示
 
-        fnc明細集計()
+        ' With no data the form has closed itself.
+        If fnc明細集計() = False Then Exit Sub
         mrs表4明細.MRows(0).BackColor = gColBTTL
         ' Head-office rows are coloured and disabled so no quantity can be typed there.
         For ii = 0 To mintJLine.Length - 1
@@ -287,6 +288,10 @@ NEXT_TENPO:
                     For jj = 4 To mdtb明細.Columns.Count - 1 Step 3
                         mdtb明細.Rows(ii)(jj) = 0
                     Next
+                Next
+                ' The TTL remainder goes back to the whole head-office stock.
+                For jj = 4 To mdtb明細.Columns.Count - 1 Step 3
+                    mdtb明細.Rows(0)(jj) = mintJLine.Sum(Function(r) CDec(mdtb明細.Rows(r)(jj - 1)))
                 Next
                 mrs表4明細.Redraw = True
         End Select
@@ -435,12 +440,14 @@ NEXT_TENPO:
                                         CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2 '　失敗メッセージ
 
                                         CntFP.cntsubFP_Disp(5)              'メッセージ画面表示
-                                        Exit For
+                                        ' Stops every colour, not only this one.
+                                        GoTo END_WRITE
                                     End If
                                 End If
                             End If
                         Next ii
                     Next jj
+END_WRITE:
                     ' An empty array, so no record is left on the shared object.
                     mobjBunpai.mudtBUNPAI = New clsBUNPAI.mclsBUNPAI.Data(-1) {}
 
@@ -808,7 +815,7 @@ NEXT_TENPO:
             If Not mrow明細 Is Nothing Then
                 ' Same four-digit naming as subAddColumns: colour 12 gives "0012".
                 ColName = Format(mdtb商品在庫.Rows(ii)("COLONO"), "0000")
-                mrow明細("在" & ColName) = mdtb商品在庫.Rows(ii)("ZKOSU")
+                mrow明細("在" & ColName) = CDec(mrow明細("在" & ColName)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
             End If
         Next
         ' TTL stock (table columns 3, 6, 9 …) is the sum of all store rows, head-office rows
@@ -1032,6 +1039,12 @@ NEXT_TENPO:
             Exit Sub
         End If
         mpKEY(0) = CInt(mdtb店舗.Rows(e.Position.MRow - 1)("店舗CD"))
+        ' With no head-office store among the chosen groups there is no stock to allocate.
+        If mintJLine.Length = 0 Then
+            MsgBox("本部在庫数オーバー", MsgBoxStyle.OkOnly, "確認")
+            e.Cancel = True
+            Exit Sub
+        End If
         ' mintJLine(0) is the table row of the first head-office store; its stock is the limit and
         ' its Ｆ cell holds the running total.
         mrow分配TTL = mdtb明細.Rows(mintJLine(0))

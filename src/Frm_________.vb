@@ -237,7 +237,8 @@ next_step:
 
         Call CntFP.cntsubFP_Disp(1)
 
-        fnc明細集計()
+        ' With no data the form has closed itself.
+        If fnc明細集計() = False Then Exit Sub
 
         '明細の合計行の色変更
         mrs表3明細.MRows(0).BackColor = gColBTTL
@@ -312,6 +313,7 @@ next_step:
                 ' caller never set it.
                 mFrm本部在庫ﾌｫﾛｰ表.ProSelRow = SelRow
                 Call mFrm本部在庫ﾌｫﾛｰ表.ShowDialog()
+                mFrm本部在庫ﾌｫﾛｰ表.Dispose()
                 mFrm本部在庫ﾌｫﾛｰ表 = Nothing
 
                 CntFP.mcntFPstrMsg = ""
@@ -331,6 +333,7 @@ next_step:
                 Dim mFrm店間移動表 As New Frm店間移動表
                 mFrm店間移動表.ProSelRow = SelRow
                 Call mFrm店間移動表.ShowDialog()
+                mFrm店間移動表.Dispose()
                 mFrm店間移動表 = Nothing
 
                 CntFP.mcntFPstrMsg = ""
@@ -601,6 +604,7 @@ next_step:
             gobjCommDB.FncGET_MSG(15, 0)
             MsgBox(gobjCommDB.mstrMsg_1, MsgBoxStyle.OkOnly, "確認")
             Me.Close()
+            mFrm集計明細.Dispose()
             Exit Function
         End If
 
@@ -693,9 +697,13 @@ next_step:
             If lngSYOHN <> ProductObj.mudtSYOHN(0).mlngCD Or intTENPO <> ProductObj.mudtSYOHN(0).mintTENPO Then
                 blnGetFLAG = ProductObj.fnc商品_get()
             End If
-            ' Continuing here skips saving the product and store, so after a failed lookup the
-            ' next row is looked up again.
+            ' Saved before the skips below, so the flag is only reused for the product and store
+            ' it was looked up for.
+            intTENPO = ProductObj.mudtSYOHN(0).mintTENPO
+            lngSYOHN = ProductObj.mudtSYOHN(0).mlngCD
             If blnGetFLAG = False Then Continue For
+            ' Sales dated before the product's mintSSDATE are not counted, as in TTL.
+            If CInt(mFrm集計明細.gudtOutTable_1.Rows(ii).Item("GDATE")) < ProductObj.mudtSYOHN(0).mintSSDATE Then Continue For
             If intI <> ProductObj.mudtSYOHN(0).mintCOLONO Then
                 '次色の場合
                 intI = ProductObj.mudtSYOHN(0).mintCOLONO
@@ -707,9 +715,6 @@ next_step:
             decVALUE = CDec(mFrm集計明細.gudtOutTable_1.Rows(ii).Item("TOT1_KOSU"))
             decTOTAL = CDec(drwNew.Item("売" & strCOLOR_SET)) + decVALUE
             drwNew.Item("売" & strCOLOR_SET) = decTOTAL
-
-            intTENPO = ProductObj.mudtSYOHN(0).mintTENPO
-            lngSYOHN = ProductObj.mudtSYOHN(0).mlngCD
 
         Next
         ReDim ProductObj.mudtSYOHN(-1)
@@ -757,6 +762,7 @@ next_step:
 
         Call CntFP.cntsubFP_Disp(3)
 
+        mFrm集計明細.Dispose()
         Return True
 
     End Function

@@ -227,9 +227,10 @@ Partial Public Class mFrmSK5017
                             Exit Select
                         End If
 
-                        ' Stores are tried in order and the loop stops at the first one where the
-                        ' item is found.
-                        For i = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
+                        ' The chosen stores are tried in order and the loop stops at the first one
+                        ' where the item is found.
+                        For i = 0 To gFrm店舗選択.mudtTENPO_SET.Length - 1
+                            If gFrm店舗選択.mudtTENPO_SET(i).blnTSEL = False Then Continue For
                             ProductObj.mudtSYOHN(0).mintTENPO = gFrm店舗選択.mudtTENPO_SET(i).intCd
 
                             blnFind = ProductObj.fnc品番検索()
@@ -247,19 +248,25 @@ Partial Public Class mFrmSK5017
                         blnFind = ProductObj.fnc品番検索()
                     End If
 
-                    ' When no store finds the item, gSizeNo is left unchanged and keeps its
-                    ' earlier value.
+                    ' When no store finds the item, no result screen opens (message 15/0).
                     If blnFind = True Then
                         gSizeNo = ProductObj.mudtSYOHN(0).mintSIZENO
+                    Else
+                        gobjCommDB.FncGET_MSG(15, 0)
+                        CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
+                        Call CntFP.cntsubFP_Disp(5)
+                        Exit Select
                     End If
                 End If
 
                 ' A size number of 0 opens the per-colour screen and anything else opens the
-                ' per-size screen; when a product code was entered, gSizeNo is not set here.
+                ' per-size screen; when a product code was entered, gSizeNo was set as the code
+                ' was looked up.
                 If gSizeNo = 0 Then
                     'UPDATE_START 2010/02/22
                     objFrm = New Frm店別色別売上在庫数()
                     objFrm.ShowDialog()
+                    objFrm.Dispose()
 
                     ' The screen is reset after the modal result form closes, so every run starts
                     ' from empty input.
@@ -269,6 +276,7 @@ Partial Public Class mFrmSK5017
                     'UPDATE_START 2010/02/22
                     objFrm2 = New Frm店別SKU別売上在庫数()
                     objFrm2.ShowDialog()
+                    objFrm2.Dispose()
 
                     Call sub画面初期化()
                     'UPDATE_END 2010/02/22
@@ -284,6 +292,7 @@ Partial Public Class mFrmSK5017
             Case 17             '設定（Ｆ１７）
                 Dim objForm As FrmSK5017_設定 = New FrmSK5017_設定
                 objForm.ShowDialog()
+                objForm.Dispose()
                 objForm = Nothing
 
                 CntFP.cntsubFP_Disp(1)

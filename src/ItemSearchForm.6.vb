@@ -340,6 +340,7 @@ Partial Public Class mFrmSK5017
 
         ' The tag and its handling apply only when the To box is not shown for this entry.
         If gudt項目Data(4).mintToTxtFlag <> 1 Then
+            Me.txt品番From.Focus()
             Me.ActiveControl.Tag = 16
             subタグ処理()
         End If
@@ -557,6 +558,7 @@ Partial Public Class mFrmSK5017
             Exit Sub
         End If
         If gudt項目Data(5).mintToTxtFlag = 0 Then
+            Me.txt季節From.Focus()
             Me.ActiveControl.Tag = 37
             subタグ処理()
         End If

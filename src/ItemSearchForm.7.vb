@@ -97,7 +97,7 @@ Partial Public Class mFrmSK5017
 
                         '「から」ラベル
                         lbl店舗から.Top = gudt項目Data(i).mintPosY
-                        lbl店舗から.Left = txt店舗From.Left + txt店舗From.Width + 1
+                        lbl店舗から.Left = cbo店舗From.Left + cbo店舗From.Width + 1
                         lbl店舗から.Visible = True
 
                         'コードTo

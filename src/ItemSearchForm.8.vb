@@ -123,7 +123,7 @@ Partial Public Class mFrmSK5017
             ' Key 30 passes the brand selection to the dialog as a filter. With brand flag 0, any
             ' brand from 0 to 999999999 is allowed. If the To box is not used, or From equals To,
             ' the filter is fixed to the From brand alone. Otherwise the From..To range applies.
-            ' Both boxes must hold numbers here, because CInt raises an exception on empty text.
+            ' An empty box counts as 0, and To is read only when its box is in use.
             If w_intHomeKey = 30 Then
                 If gudt項目Data(3).mintFlag = 0 Then
                     .mblnInCond1_Flag = True
@@ -131,16 +131,16 @@ Partial Public Class mFrmSK5017
                     .mlngInCond1_From = 0
                     .mlngInCond1_To = 999999999
                 Else
-                    If gudt項目Data(3).mintToTxtFlag = 0 Or CInt(txtブランドFrom.Text) = CInt(txtブランドTo.Text) Then
+                    If gudt項目Data(3).mintToTxtFlag = 0 OrElse CInt(Val(txtブランドFrom.Text)) = CInt(Val(txtブランドTo.Text)) Then
                         .mblnInCond1_Flag = False
                         .mstrInCond1_Name = Replace(gudt項目Data(3).mstrName, "*", "")
-                        .mlngInCond1_From = CInt(txtブランドFrom.Text)
-                        .mlngInCond1_To = CInt(txtブランドFrom.Text)
+                        .mlngInCond1_From = CInt(Val(txtブランドFrom.Text))
+                        .mlngInCond1_To = CInt(Val(txtブランドFrom.Text))
                     Else
                         .mblnInCond1_Flag = True
                         .mstrInCond1_Name = Replace(gudt項目Data(3).mstrName, "*", "")
-                        .mlngInCond1_From = CInt(txtブランドFrom.Text)
-                        .mlngInCond1_To = CInt(txtブランドTo.Text)
+                        .mlngInCond1_From = CInt(Val(txtブランドFrom.Text))
+                        .mlngInCond1_To = CInt(Val(txtブランドTo.Text))
                     End If
                 End If
             End If
@@ -397,7 +397,7 @@ Partial Public Class mFrmSK5017
             ' Codes are compared as numbers, not text, so From "90" and To "100" pass, whereas a
             ' text comparison would put "90" above "100". If message 16,16 cannot be fetched, the
             ' previous message text is shown.
-            If CInt(Me.txtブランドFrom.Text) > CInt(Me.txtブランドTo.Text) Then
+            If CInt(Val(Me.txtブランドFrom.Text)) > CInt(Me.txtブランドTo.Text) Then
 
                 With gobjCommDB
                     If .FncGET_MSG(16, 16) = True Then
@@ -444,6 +444,8 @@ Partial Public Class mFrmSK5017
             Subブランド自由選択()
         Else
             If gudt項目Data(3).mintToTxtFlag = 0 Then
+                ' The brand box takes the focus, so its picker opens and fills it.
+                Me.txtブランドFrom.Focus()
                 Me.ActiveControl.Tag = 15
                 subタグ処理()
             End If
@@ -483,8 +485,8 @@ Partial Public Class mFrmSK5017
 
     Private Sub cboブランドTo_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboブランドTo.DropDown
 
-        intSaveComboBoxHeight = Me.cboブランドFrom.Height
-        intSaveComboBoxWidth = Me.cboブランドFrom.Width
+        intSaveComboBoxHeight = Me.cboブランドTo.Height
+        intSaveComboBoxWidth = Me.cboブランドTo.Width
         Me.cboブランドTo.SetBounds(Me.txtブランドTo.Left, Me.txtブランドTo.Top, Me.cboブランドTo.Left + Me.cboブランドTo.Width - Me.txtブランドTo.Left, Me.txtブランドTo.Height)
         Me.cboブランドTo.MaxDropDownItems = 10
 
@@ -649,6 +651,7 @@ Partial Public Class mFrmSK5017
                 Sub店舗自由選択()
             Else
                 If gudt項目Data(1).mintToTxtFlag = 0 Then
+                    Me.txt店舗From.Focus()
                     Me.ActiveControl.Tag = 1
                     subタグ処理()
                 End If

@@ -185,7 +185,8 @@ Partial Public Class mFrmSK5017
         ' Label click does nothing when the item flag is 10 or 11.
         If (gudt項目Data(6).mintFlag = 10) Or (gudt項目Data(6).mintFlag = 11) Then Exit Sub
         If gudt項目Data(6).mintToTxtFlag = 0 Then
-            ' The active control is tagged 11 before subタグ処理 runs.
+            ' The item box takes the focus and is tagged 11 before subタグ処理 runs.
+            txtアイテムFrom.Focus()
             ActiveControl.Tag = 11
             subタグ処理()
         End If

@@ -15,7 +15,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
 
     Private mdtb店舗 As New Data.DataTable
     Private mintJigyobu() As Integer
-    Private mintJLine() As Integer
+    Private mintJLine() As Integer = {}
     Private mintGroup() As Integer
 
     Private mblnCheckCancel As Boolean = True
@@ -243,8 +243,8 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
 
         CntFP.cntsubFP_Disp(1)
         ' fnc明細集計 builds the columns and binds the grid, so the row colouring below has to come
-        ' after it.
-        fnc明細集計()
+        ' after it. With no data the form has closed itself.
+        If fnc明細集計() = False Then Exit Sub
 
         mrs表8明細.MRows(0).BackColor = gColBTTL
         ' Head-office rows are coloured and disabled. Their 在 is the stock allocated from, and
@@ -297,6 +297,11 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
                     For intCol As Integer = 4 To mdtb明細.Columns.Count - 1 Step 3
                         mdtb明細.Rows(intRow).Item(intCol) = 0
                     Next
+                Next
+                ' The TTL Ｆ goes back to the whole head-office stock.
+                For intCol As Integer = 4 To mdtb明細.Columns.Count - 1 Step 3
+                    Dim intStock As Integer = intCol - 1
+                    mdtb明細.Rows(0).Item(intCol) = mintJLine.Sum(Function(r) CDec(mdtb明細.Rows(r).Item(intStock)))
                 Next
                 mrs表8明細.Redraw = True
         End Select
@@ -445,7 +450,8 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
                                     gobjCommDB.FncGET_MSG(157, 20)      '　書込みＮＧ
                                     CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
                                     CntFP.cntsubFP_Disp(5)
-                                    Exit For
+                                    ' Stops every SKU, not only this one.
+                                    GoTo END_WRITE
                                 End If
                             End If
 
@@ -453,6 +459,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
 
                     Next j
                 Next
+END_WRITE:
 
                 mobjBunpai.mudtBUNPAI = New clsBUNPAI.mclsBUNPAI.Data(-1) {}
 
@@ -1179,6 +1186,12 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
                 Exit Sub
             End If
 
+            ' With no head-office store among the chosen groups there is no stock to allocate.
+            If mintJLine.Length = 0 Then
+                MsgBox("本部在庫数オーバー", MsgBoxStyle.OkOnly, "確認")
+                e.Cancel = True
+                Exit Sub
+            End If
             Row1 = mdtb明細.Rows(mintJLine(0))
             If Not Row1 Is Nothing Then
 

@@ -4,14 +4,14 @@ Imports SK5017
 <Collection("program")>
 Public Class AllocationTests
 
-    Private Shared Function Open(Of T As Form)(ByVal key As Keys, ByVal part As String) As T
-        Screens.ChooseGroups(1)
+    Private Shared Function Open(Of T As Form)(ByVal key As Keys, ByVal part As String, Optional ByVal brand As String = "10", Optional ByVal group As Integer = 1) As T
+        Screens.ChooseGroups(group)
         Dim f As Form
-        If part = "A100" Then
-            f = Screens.Show(Of Frm店別色別売上在庫数)("10", part)
+        If part <> "B200" Then
+            f = Screens.Show(Of Frm店別色別売上在庫数)(brand, part)
             Screens.Rows(CType(f, Frm店別色別売上在庫数).mrs表3明細)
         Else
-            f = Screens.Show(Of Frm店別SKU別売上在庫数)("10", part)
+            f = Screens.Show(Of Frm店別SKU別売上在庫数)(brand, part)
             Screens.Rows(CType(f, Frm店別SKU別売上在庫数).mrs表7明細)
         End If
         Ui.Press(f, key, False)
@@ -26,10 +26,21 @@ Public Class AllocationTests
         Next
     End Sub
 
-    Private Shared Function Allocations(ByVal fromDenp As Integer) As String
-        Return String.Join(" ", Db.Table("SELECT DENP, TENPO, OUTTENPO, COLONO, JAN, KOSU FROM BUNPAI WHERE BFLAG = 3 AND DENP >= " & fromDenp & " ORDER BY DENP").Rows.Cast(Of DataRow)().
+    Private Shared Function Allocations(ByVal fromDenp As Integer, Optional ByVal kind As Integer = 3) As String
+        Return String.Join(" ", Db.Table("SELECT DENP, TENPO, OUTTENPO, COLONO, JAN, KOSU FROM BUNPAI WHERE BFLAG = " & kind & " AND DENP >= " & fromDenp & " ORDER BY DENP").Rows.Cast(Of DataRow)().
                            Select(Function(r) String.Join("/", r.ItemArray)))
     End Function
+
+    ''' <summary>Presses F12 and confirms it while the database refuses records with a quantity of 5.</summary>
+    Private Shared Sub F12RefusingQuantity5(ByVal f As Form)
+        Db.Table("ALTER TABLE BUNPAI ADD CONSTRAINT TEST_KOSU CHECK (KOSU <> 5) NOT VALID")
+        Try
+            Ui.Press(f, Keys.F12, False)
+            Ui.AnswerMessage(DialogResult.Yes)
+        Finally
+            Db.Table("ALTER TABLE BUNPAI DROP CONSTRAINT TEST_KOSU")
+        End Try
+    End Sub
 
     <Fact>
     Public Sub Follow_RefusesMoreThanHeadOfficeStock_ShowsFreeStock_F3Clears()
@@ -45,6 +56,33 @@ Public Class AllocationTests
         Ui.Press(f, Keys.F3)
         Assert.Equal("0", ResultScreenTests.Figures(Screens.Rows(grid), "Ｆ0001")(11))
         CloseAll(f)
+    End Sub
+
+    <Fact>
+    Public Sub Follow_WithoutHeadOfficeInTheChosenGroups_OpensAndRefusesEveryQuantity()
+        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100", group:=2)
+        Screens.Rows(f.mrs表4明細)
+        Grids.EditCell(f.mrs表4明細, 1, 2, "1", False)
+        Assert.Equal("本部在庫数オーバー", Ui.AnswerMessage())
+        CloseAll(f)
+        Dim s = Open(Of Frm本部SKU在庫ﾌｫﾛｰ表)(Keys.F10, "B200", group:=2)
+        Screens.Rows(s.mrs表8明細)
+        Grids.EditCell(s.mrs表8明細, 1, 2, "1", False)
+        Assert.Equal("本部在庫数オーバー", Ui.AnswerMessage())
+        CloseAll(s)
+    End Sub
+
+    <Fact>
+    Public Sub FollowAndTransfer_SumTheStockOfAColoursSizes()
+        ' G700 colour 1: head office holds 5 one-size and 3 in M, store 11 holds 2 and 1.
+        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "G700", "20")
+        Dim t = ResultScreenTests.Figures(Screens.Rows(f.mrs表4明細), "在0001")
+        Assert.Equal({"8", "3"}, {t(1), t(11)})
+        CloseAll(f)
+        Dim g = Open(Of Frm店間移動表)(Keys.F11, "G700", "20")
+        t = ResultScreenTests.Figures(Screens.Rows(g.mrs表5明細), "前0001", "後0001")
+        Assert.Equal({"8/8", "3/3"}, {t(1), t(11)})
+        CloseAll(g)
     End Sub
 
     <Fact>
@@ -67,6 +105,47 @@ Public Class AllocationTests
         Ui.AnswerMessage(DialogResult.Yes)
         Assert.Equal(serial & "/1/11/1/4900000000011/3", Allocations(serial))
         Assert.Equal(serial + 2, Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1"))
+        CloseAll(f)
+    End Sub
+
+    <Fact>
+    Public Sub Follow_AFailedWriteStopsF12_AndShowsTheFailure()
+        Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
+        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100")
+        Dim grid = f.mrs表4明細
+        Screens.Rows(grid)
+        Grids.EditCell(grid, 2, 2, "5")
+        Grids.EditCell(grid, 3, 5, "2")
+        F12RefusingQuantity5(f)
+        ' Colour 1's record failed; colour 2's is not written after it.
+        Assert.Equal("更新に失敗しました。", Ui.Run(Function() f.CntFP.mcntFPstrMsg))
+        Assert.Equal("", Allocations(serial))
+        CloseAll(f)
+    End Sub
+
+    <Fact>
+    Public Sub Transfer_AFailedWriteKeepsTheCancelledTransfers_TheNextF12DeletesTheirRecords()
+        Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
+        Dim f = Open(Of Frm店間移動表)(Keys.F11, "A100")
+        Dim grid = f.mrs表5明細
+        Screens.Rows(grid)
+        For Each quantities In {({"3", "2"}), ({"5", "0"})}
+            Grids.ClickCell(grid, 1, 2, False)
+            Dim d = Ui.WaitForm(Of Frm移動先設定)()
+            Grids.EditCell(d.dgv移動先店舗, 0, 2, quantities(0))
+            Grids.EditCell(d.dgv移動先店舗, 1, 2, quantities(1))
+            Ui.Press(d, Keys.F12)
+            Ui.WaitClosed(d)
+            If quantities(0) = "3" Then
+                Ui.Press(f, Keys.F12, False)
+                Ui.AnswerMessage(DialogResult.Yes)
+            Else
+                F12RefusingQuantity5(f)     ' store 11's change fails before store 12's cancel
+            End If
+        Next
+        Ui.Press(f, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        Assert.Equal(serial & "/1/11/1/4900000000011/5", Allocations(serial, 4))
         CloseAll(f)
     End Sub
 

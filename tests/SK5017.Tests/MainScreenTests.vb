@@ -145,6 +145,49 @@ Public Class MainScreenTests
     End Sub
 
     <Fact>
+    Public Sub F12_LooksThePartUpInTheChosenStores_AndStopsWhenNoneHasIt()
+        Dim f As mFrmSK5017 = Ui.Main
+        ' D400 is a product of store 21 (group 2) alone, with sizes.
+        Screens.ChooseGroups(2)
+        Dim sku = Screens.Show(Of Frm店別SKU別売上在庫数)("20", "D400")
+        Assert.Equal("2", ResultScreenTests.Figures(Screens.Rows(sku.mrs表7明細), "在00010001")(21))
+        Ui.Press(sku, Keys.F1)
+        Ui.WaitClosed(sku)
+
+        Screens.ChooseGroups(1)
+        Ui.Type(f.txtブランドFrom, "20")
+        Ui.Press(f, Keys.Enter)
+        Ui.Type(f.txt品番From, "D400")
+        Ui.Press(f, Keys.Enter)
+        Ui.Press(f, Keys.F12, False)
+        Ui.Wait()
+        Assert.Equal("該当するデータがありません。", Ui.Run(Function() f.CntFP.mcntFPstrMsg))
+        Assert.Equal({"mFrmSK5017"}, Ui.Run(Function() Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).Select(Function(x) x.Name).ToArray()))
+        Abort()
+    End Sub
+
+    <Fact>
+    Public Sub StoreRangeLaidOutAfterItsList_AnEmptyBrandFromPassesTheBrandRangeCheck()
+        Assert.Equal("True|ブランドB|mFrmSK5017", ChildProcess.RunScenario(AddressOf Ranges,
+            Sub(dir)
+                ChildProcess.SetXmlField(dir, Definition, "Xml店舗", 2, "0001")
+                ChildProcess.SetXmlField(dir, Definition, "Xml店舗", 12, "000000001")
+                ChildProcess.SetXmlField(dir, Definition, "Xmlブランド", 12, "000000001")
+            End Sub))
+    End Sub
+
+    Public Shared Function Ranges() As String
+        Dim f As mFrmSK5017 = Ui.Main
+        Dim apart As Boolean = Ui.Run(Function() f.lbl店舗から.Left > f.cbo店舗From.Right)
+        Ui.Type(f.txtブランドFrom, "")
+        Ui.Press(f, Keys.Enter)
+        Ui.Type(f.txtブランドTo, "20")
+        Ui.Press(f, Keys.Enter)
+        Return apart & "|" & Ui.Run(Function() f.lblブランドTo.Text) & "|" &
+            String.Join(",", Ui.Run(Function() Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).Select(Function(x) x.Name).ToArray()))
+    End Function
+
+    <Fact>
     Public Sub F1_EndsTheProgram_WritingOperatorAndLevelBackToTheSettings()
         ' Started with operator 2 (level 1 in TANTO; the settings say 0).
         Dim result As String = ChildProcess.RunScenario(AddressOf EndWithF1,

@@ -25,6 +25,15 @@ Public Class PickerTests
     <Fact>
     Public Sub HomeOnPartNumber_ListsThePartsOfTheBrandTyped_AndFillsBrandPartSeasonAndItem()
         Dim f As mFrmSK5017 = Ui.Main
+        ' An empty brand box, which its check allows, lists no part.
+        Ui.Type(f.txtブランドFrom, "")
+        Ui.Press(f, Keys.Enter)
+        Ui.Press(f, Keys.Home, False)
+        Dim p = Ui.WaitForm(Of frmMASTER_GET.mfrmMASTER_GET)()
+        Assert.Equal(0, Ui.Run(Function() CType(p.Controls.Find("lvwList", True)(0), ListView).Items.Count))
+        Ui.Press(p, Keys.Escape)
+        Ui.WaitClosed(p)
+
         Ui.Type(f.txtブランドFrom, "10")
         Ui.Press(f, Keys.Enter)
         Ui.Press(f, Keys.Home, False)
@@ -40,8 +49,7 @@ Public Class PickerTests
         Dim f As mFrmSK5017 = Ui.Main
         Ui.Type(f.txtブランドFrom, "20")
         Ui.Press(f, Keys.Enter)
-        Ui.Run(Sub() f.txtブランドFrom.Focus())
-        Screens.Click(f.lblブランド, False)          ' the label opens the master of the box with focus
+        Screens.Click(f.lblブランド, False)          ' focus is in the part box: the label opens the brand master
         Dim p = Ui.WaitForm(Of frmMASTER_GET.mfrmMASTER_GET)()
         Assert.Equal("ブランド参照", Ui.Run(Function() p.Text))
         Ui.Press(p, Keys.Escape)

@@ -62,6 +62,20 @@ Public Class ResultScreenTests
     End Sub
 
     <Fact>
+    Public Sub SalesBeforeTheSalesStartDate_AreNotCounted()
+        ' E500 and F600 start selling after today; stores 11 and 12 sold them today.
+        Screens.ChooseGroups(1)
+        Dim f = Screens.Show(Of Frm店別色別売上在庫数)("20", "E500")
+        Dim t = Figures(Screens.Rows(f.mrs表3明細), "売0001", "在0001")
+        Assert.Equal({"0/1", "0/1"}, {t(0), t(11)})
+        CloseScreen(f)
+        Dim s = Screens.Show(Of Frm店別SKU別売上在庫数)("20", "F600")
+        t = Figures(Screens.Rows(s.mrs表7明細), "売00010001", "在00010001")
+        Assert.Equal({"0/1", "0/1"}, {t(0), t(12)})
+        CloseScreen(s)
+    End Sub
+
+    <Fact>
     Public Sub PartWithNeitherStockNorSales_ShowsNoDataAndCloses()
         Screens.ChooseGroups(1)
         Dim m = Ui.Main
