@@ -31,6 +31,25 @@ Public Class AllocationTests
                            Select(Function(r) String.Join("/", r.ItemArray)))
     End Function
 
+    ''' <summary>Opens the A100 follow screen and enters 5 of colour 1 for store 11 and 2 of colour 2 for store 12.</summary>
+    Private Shared Function FollowWithTwoQuantities() As Frm本部在庫ﾌｫﾛｰ表
+        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100")
+        Screens.Rows(f.mrs表4明細)
+        Grids.EditCell(f.mrs表4明細, 2, 2, "5")
+        Grids.EditCell(f.mrs表4明細, 3, 5, "2")
+        Return f
+    End Function
+
+    ''' <summary>Sets, in the transfer dialog of store 1's colour 1, the quantities moved to stores 11 and 12.</summary>
+    Private Shared Sub SetTransfers(ByVal grid As DataGridView, ByVal to11 As String, ByVal to12 As String)
+        Grids.ClickCell(grid, 1, 2, False)
+        Dim d = Ui.WaitForm(Of Frm移動先設定)()
+        Grids.EditCell(d.dgv移動先店舗, 0, 2, to11)
+        Grids.EditCell(d.dgv移動先店舗, 1, 2, to12)
+        Ui.Press(d, Keys.F12)
+        Ui.WaitClosed(d)
+    End Sub
+
     ''' <summary>Presses F12 and confirms it while the database refuses records with a quantity of 5.</summary>
     Private Shared Sub F12RefusingQuantity5(ByVal f As Form)
         Db.Table("ALTER TABLE BUNPAI ADD CONSTRAINT TEST_KOSU CHECK (KOSU <> 5) NOT VALID")
@@ -88,11 +107,8 @@ Public Class AllocationTests
     <Fact>
     Public Sub Follow_F12WritesAllocations_ThenChangesAndDeletesThem()
         Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
-        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100")
+        Dim f = FollowWithTwoQuantities()
         Dim grid = f.mrs表4明細
-        Screens.Rows(grid)
-        Grids.EditCell(grid, 2, 2, "5")
-        Grids.EditCell(grid, 3, 5, "2")
         Ui.Press(f, Keys.F12, False)
         Ui.AnswerMessage(DialogResult.Yes)
         Assert.Equal("更新が完了しました。2件", Ui.Run(Function() f.CntFP.mcntFPstrMsg))
@@ -111,11 +127,7 @@ Public Class AllocationTests
     <Fact>
     Public Sub Follow_AFailedWriteStopsF12_AndShowsTheFailure()
         Dim serial As Integer = Db.Scalar("SELECT IDBAN FROM SYSTM WHERE KAISYA = 1")
-        Dim f = Open(Of Frm本部在庫ﾌｫﾛｰ表)(Keys.F10, "A100")
-        Dim grid = f.mrs表4明細
-        Screens.Rows(grid)
-        Grids.EditCell(grid, 2, 2, "5")
-        Grids.EditCell(grid, 3, 5, "2")
+        Dim f = FollowWithTwoQuantities()
         F12RefusingQuantity5(f)
         ' Colour 1's record failed; colour 2's is not written after it.
         Assert.Equal("更新に失敗しました。", Ui.Run(Function() f.CntFP.mcntFPstrMsg))
@@ -129,20 +141,11 @@ Public Class AllocationTests
         Dim f = Open(Of Frm店間移動表)(Keys.F11, "A100")
         Dim grid = f.mrs表5明細
         Screens.Rows(grid)
-        For Each quantities In {({"3", "2"}), ({"5", "0"})}
-            Grids.ClickCell(grid, 1, 2, False)
-            Dim d = Ui.WaitForm(Of Frm移動先設定)()
-            Grids.EditCell(d.dgv移動先店舗, 0, 2, quantities(0))
-            Grids.EditCell(d.dgv移動先店舗, 1, 2, quantities(1))
-            Ui.Press(d, Keys.F12)
-            Ui.WaitClosed(d)
-            If quantities(0) = "3" Then
-                Ui.Press(f, Keys.F12, False)
-                Ui.AnswerMessage(DialogResult.Yes)
-            Else
-                F12RefusingQuantity5(f)     ' store 11's change fails before store 12's cancel
-            End If
-        Next
+        SetTransfers(grid, "3", "2")
+        Ui.Press(f, Keys.F12, False)
+        Ui.AnswerMessage(DialogResult.Yes)
+        SetTransfers(grid, "5", "0")
+        F12RefusingQuantity5(f)     ' store 11's change fails before store 12's cancel
         Ui.Press(f, Keys.F12, False)
         Ui.AnswerMessage(DialogResult.Yes)
         Assert.Equal(serial & "/1/11/1/4900000000011/5", Allocations(serial, 4))
