@@ -17,16 +17,16 @@ Public Class FrmSK5017_設定
         Next i
         Me.CntHP.mcntHP_Disp()
         Me.CntFP.mcntFPintF_FUNC(0) = True
-        Me.CntFP.mcntFPintF_FUNC(1) = True
-        Me.CntFP.mcntFPstrL_NAME(1) = ("F" & 1)           '終了
-        Me.CntFP.mcntFPstrB_NAME(1) = "終了"
-        Me.CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-        Me.CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
-        Me.CntFP.mcntFPintF_FUNC(3) = True
-        Me.CntFP.mcntFPstrL_NAME(3) = ("F" & 3)           '中止
-        Me.CntFP.mcntFPstrB_NAME(3) = "中止"
-        Me.CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-        Me.CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+        Me.CntFP.mcntFPintF_FUNC(F終了) = True
+        Me.CntFP.mcntFPstrL_NAME(F終了) = ("F" & F終了)           '終了
+        Me.CntFP.mcntFPstrB_NAME(F終了) = "終了"
+        Me.CntFP.mcntFPcolBColor(F終了) = System.Drawing.Color.LightCoral
+        Me.CntFP.mcntFPcolFColor(F終了) = System.Drawing.Color.Black
+        Me.CntFP.mcntFPintF_FUNC(F中止) = True
+        Me.CntFP.mcntFPstrL_NAME(F中止) = ("F" & F中止)           '中止
+        Me.CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        Me.CntFP.mcntFPcolBColor(F中止) = System.Drawing.Color.LightPink
+        Me.CntFP.mcntFPcolFColor(F中止) = System.Drawing.Color.Red
         Me.CntFP.mcntFPintF_FUNC(F実行) = True
         Me.CntFP.mcntFPstrL_NAME(F実行) = ("F" & F実行)           '実行
         Me.CntFP.mcntFPstrB_NAME(F実行) = "実行"

@@ -97,7 +97,7 @@ Partial Public Class mFrmSK5017
 
         ' Function keys F1 to F24 have key codes 112 to 135, so subtracting 111 gives the key
         ' number, e.g. F12 (123) becomes 12.
-        If 112 <= e.KeyCode And e.KeyCode <= 135 Then       'Ｆキー処理
+        If Keys.F1 <= e.KeyCode And e.KeyCode <= Keys.F24 Then       'Ｆキー処理
             CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
 
         ElseIf e.KeyCode = Keys.Home Then
@@ -161,20 +161,20 @@ Partial Public Class mFrmSK5017
         Cursor.Current = Cursors.WaitCursor
 
         Select Case e
-            Case 1              '終了（Ｆ１）
+            Case F終了              '終了（Ｆ１）
                 Call Me.Close()
 
-            Case 3 '画面再表示（Ｆ３）
+            Case F中止 '画面再表示（Ｆ３）
                 Call sub画面初期化()
-            Case 12             '画面印刷（Ｆ１２）
+            Case F表示             '画面印刷（Ｆ１２）
                 ' Clears the message line so a message from an earlier try does not stay on
                 ' screen.
                 CntFP.mcntFPstrMsg = ""
                 Call CntFP.cntsubFP_Disp(5)
                 ' Only under this store and flag combination do the groups picked in gFrm店舗選択 take
                 ' the place of the single store in txt店舗From.
-                If gintIni処理店舗 = 99999 And _
-                   (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+                If gintIni処理店舗 = C_AllTenpo And _
+                   (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
                     If gFrm店舗選択.mudtGROUP_SET Is Nothing = True Then
                         gobjCommDB.FncGET_MSG(103, 60)
                         CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
@@ -218,8 +218,8 @@ Partial Public Class mFrmSK5017
                     ProductObj.mudtSYOHN(0).mintKAISYA = gintIni会社
                     ProductObj.mudtSYOHN(0).mstrHINBAN = txt品番From.Text.TrimEnd
 
-                    If gintIni処理店舗 = 99999 And _
-                      (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+                    If gintIni処理店舗 = C_AllTenpo And _
+                      (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
                         If gFrm店舗選択.mudtGROUP_SET Is Nothing = True Then
                             gobjCommDB.FncGET_MSG(103, 60)
                             CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
@@ -281,15 +281,15 @@ Partial Public Class mFrmSK5017
                     Call sub画面初期化()
                     'UPDATE_END 2010/02/22
                 End If
-            Case 13             'データ呼出（Ｆ１３）
+            Case F担当             'データ呼出（Ｆ１３）
                 'UPDATE_START 2010/02/19
                 gblnChk_Cancel = True
-                gintTag = 91
+                gintTag = C_担当者変更
                 subHome_Key_Down(gintTag)
                 'UPDATE_END2010/02/19
 
                 CntFP.cntsubFP_Disp(1)
-            Case 17             '設定（Ｆ１７）
+            Case F設定             '設定（Ｆ１７）
                 Dim objForm As FrmSK5017_設定 = New FrmSK5017_設定
                 objForm.ShowDialog()
                 objForm.Dispose()

@@ -83,7 +83,7 @@ Partial Public Class mFrmSK5017
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -147,7 +147,7 @@ Partial Public Class mFrmSK5017
 
         ' 99999 leaves the store free to choose. Any other value fixes the store fields to that
         ' store and disables them.
-        If gintIni処理店舗 <> 99999 Then
+        If gintIni処理店舗 <> C_AllTenpo Then
             txt店舗From.Text = Format(gintIni処理店舗, "#0")
             lbl店舗From.Text = fncTenpo_Nm_Get(gintIni処理店舗)
             txt店舗From.Enabled = False
@@ -190,7 +190,7 @@ Partial Public Class mFrmSK5017
 
     End Sub
 
-    Private Sub FrmSK5017_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub mFrmSK5017_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' Both full-width and half-width spaces are removed from the title.
         gHeaderTitle = Replace(Replace(gudt項目Data(0).mstrMemo1.TrimEnd, "　", ""), " ", "")
@@ -214,27 +214,27 @@ Partial Public Class mFrmSK5017
         'FunctionKey表示
         CntFP.mcntFP_Init()
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F" & CStr(1) : CntFP.mcntFPstrB_NAME(1) = "終了"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral : CntFP.mcntFPcolFColor(1) = Color.Black
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了 : CntFP.mcntFPstrB_NAME(F終了) = "終了"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral : CntFP.mcntFPcolFColor(F終了) = Color.Black
 
-        CntFP.mcntFPintF_FUNC(3) = True
-        CntFP.mcntFPstrL_NAME(3) = "F" & CStr(3) : CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = Color.LightPink : CntFP.mcntFPcolFColor(3) = Color.Red
+        CntFP.mcntFPintF_FUNC(F中止) = True
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止 : CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink : CntFP.mcntFPcolFColor(F中止) = Color.Red
 
-        CntFP.mcntFPintF_FUNC(12) = True
-        CntFP.mcntFPstrL_NAME(12) = "F" & CStr(12) : CntFP.mcntFPstrB_NAME(12) = "表示"
-        CntFP.mcntFPcolBColor(12) = gcolB表示 : CntFP.mcntFPcolFColor(12) = gcolF表示
+        CntFP.mcntFPintF_FUNC(F表示) = True
+        CntFP.mcntFPstrL_NAME(F表示) = "F" & F表示 : CntFP.mcntFPstrB_NAME(F表示) = "表示"
+        CntFP.mcntFPcolBColor(F表示) = gcolB表示 : CntFP.mcntFPcolFColor(F表示) = gcolF表示
 
         ' Slots 13 and 17 are labelled F1 and F5, so a slot number is not the same as the key
         ' label. Both stay disabled while the operator is being asked for.
-        CntFP.mcntFPintF_FUNC(13) = False
-        CntFP.mcntFPstrL_NAME(13) = "F" & CStr(1) : CntFP.mcntFPstrB_NAME(13) = "担当者"
-        CntFP.mcntFPcolBColor(13) = Color.LightGray : CntFP.mcntFPcolFColor(13) = Color.Black
+        CntFP.mcntFPintF_FUNC(F担当) = False
+        CntFP.mcntFPstrL_NAME(F担当) = "F" & 1 : CntFP.mcntFPstrB_NAME(F担当) = "担当者"
+        CntFP.mcntFPcolBColor(F担当) = Color.LightGray : CntFP.mcntFPcolFColor(F担当) = Color.Black
 
-        CntFP.mcntFPintF_FUNC(17) = False
-        CntFP.mcntFPstrL_NAME(17) = "F" & CStr(5) : CntFP.mcntFPstrB_NAME(17) = "設定"
-        CntFP.mcntFPcolBColor(17) = Color.LightGray : CntFP.mcntFPcolFColor(17) = Color.Black
+        CntFP.mcntFPintF_FUNC(F設定) = False
+        CntFP.mcntFPstrL_NAME(F設定) = "F" & 5 : CntFP.mcntFPstrB_NAME(F設定) = "設定"
+        CntFP.mcntFPcolBColor(F設定) = Color.LightGray : CntFP.mcntFPcolFColor(F設定) = Color.Black
         CntFP.cntsubFP_Disp(1)
 
         ' The operator prompt repeats until header slot 8 holds a code above zero, so the screen
@@ -247,11 +247,11 @@ Partial Public Class mFrmSK5017
         CntHP.mcntHP_Disp()
 
         ' The keys are enabled only after an operator has been set.
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPintF_FUNC(3) = True
-        CntFP.mcntFPintF_FUNC(12) = True
-        CntFP.mcntFPintF_FUNC(13) = True
-        CntFP.mcntFPintF_FUNC(17) = True
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPintF_FUNC(F中止) = True
+        CntFP.mcntFPintF_FUNC(F表示) = True
+        CntFP.mcntFPintF_FUNC(F担当) = True
+        CntFP.mcntFPintF_FUNC(F設定) = True
 
         rbn1_2.Checked = True
         gblnChk_Cancel = False
@@ -347,7 +347,7 @@ Partial Public Class mFrmSK5017
         CntFP.cntsubFP_Disp(5)
         ' The lookup is skipped when cancel is set, the field has an input error, the code is zero
         ' or blank, or item 2 is set up with a To field.
-        If Not gblnChk_Cancel And Not txt商品From.NnsErrValue And Not (Val(txt商品From.Text) = 0) And gudt項目Data(2).mintToTxtFlag = 0 Then
+        If Not gblnChk_Cancel And Not txt商品From.NnsErrValue And Not (Val(txt商品From.Text) = 0) And gudt項目Data(C_商品).mintToTxtFlag = 0 Then
             ReDim ProductObj.mudtSYOHN(0)
             ProductObj.mudtSYOHN(0).mintKAISYA = gintIni会社
             ProductObj.mudtSYOHN(0).mlngCD = CLng(txt商品From.Text)
@@ -392,7 +392,7 @@ Partial Public Class mFrmSK5017
         If Val(txt品番From.Text) = 0 Then
             Exit Sub
         End If
-        If gudt項目Data(4).mintToTxtFlag <> 0 Then
+        If gudt項目Data(C_品番).mintToTxtFlag <> 0 Then
             Exit Sub
         End If
         ' The part lookup needs the brand field to hold a number, because it is converted with

@@ -17,7 +17,7 @@ Partial Public Class mFrmSK5017
 
         'XXXX."NAME"をクリックした場合の処理
         'XXXXXに該当する値が入力された場合もこのサブを通過する
-        Dim intKENSAKU As Boolean
+        Dim blnKENSAKU As Boolean
         Dim lngTANTO As Long
 
 
@@ -34,8 +34,8 @@ Partial Public Class mFrmSK5017
             gobjTanto.mlngCD = lngTANTO
 
             '２．マスターチェック
-            intKENSAKU = gobjTanto.fncTANTO_Check()
-            If intKENSAKU = True Then '存在チェック
+            blnKENSAKU = gobjTanto.fncTANTO_Check()
+            If blnKENSAKU = True Then '存在チェック
 
                 If blnCheck = True Then
 
@@ -157,9 +157,8 @@ Partial Public Class mFrmSK5017
     End Function
 
     ''' <summary>
-    ''' Builds the default definitions and saves them, so later runs read the file instead. mXml画面定義
-    ''' must already exist, because it is filled here, not created. Every item row shares one
-    ''' layout: comma-separated, space-padded, with index 0 as the Dummy slot and a trailing comma.
+    ''' Builds the default definitions and saves them, so later runs read the file instead. Every
+    ''' item row shares one layout: comma-separated, space-padded, with index 0 as the Dummy slot and a trailing comma.
     ''' Split therefore yields 20 elements, indices 0 to 19, in the order named by Xml名称.
     ''' </summary>
     Private Sub subXML_NoFile()
@@ -205,7 +204,7 @@ Partial Public Class mFrmSK5017
         mXml画面定義.Xml表9移動入 = "Dummy,移動入            ,0001,015,0050,0000,0000,0000,0000,00000,0000,売                   ,000000000,0000000000000,0000000000000,0000000000,00000000,                                                         ,                  ,"
         mXml画面定義.Xml表9後在 = "Dummy,後在                ,0001,016,0050,0000,0000,0000,0000,00000,0000,在                   ,000000000,0000000000000,0000000000000,0000000000,00000000,                                                         ,                  ,"
 
-        ' The radio row has its own layout, the same one subチェックボックス定義変換処理 reads: 1 flag, 2 group
+        ' The radio row has its own layout, the one subラジオボックス定義変換処理 reads: 1 flag, 2 group
         ' name, 3 to 6 position and size, then six groups of flag, X, Y and label at 7 to 30. The
         ' three trailing commas add empty elements 31 to 33.
         mXml画面定義.Xmlラジオ1 = "　Use     ,1,売上期間,100,490,800,055,1,130,025,日,1,330,025,週,1,530,025,月,0,000,000,NotUse,0,000,000,NotUse,0,000,000,NotUse,,,"
@@ -242,140 +241,140 @@ Partial Public Class mFrmSK5017
 
         '店舗コード
         strData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strData, 1)
+        Call sub各項目定義変換処理(strData, C_店舗)
 
         '商品コード
         strData = Split(mXml画面定義.Xml商品, ",")
-        Call sub各項目定義変換処理(strData, 2)
+        Call sub各項目定義変換処理(strData, C_商品)
 
         'ブランドコード
         strData = Split(mXml画面定義.Xmlブランド, ",")
-        Call sub各項目定義変換処理(strData, 3)
+        Call sub各項目定義変換処理(strData, C_ブランド)
 
         '品番
         strData = Split(mXml画面定義.Xml品番, ",")
-        Call sub各項目定義変換処理(strData, 4)
+        Call sub各項目定義変換処理(strData, C_品番)
 
         '季節
         strData = Split(mXml画面定義.Xml季節, ",")
-        Call sub各項目定義変換処理(strData, 5)
+        Call sub各項目定義変換処理(strData, C_季節)
 
         'アイテム
         strData = Split(mXml画面定義.Xmlアイテム, ",")
-        Call sub各項目定義変換処理(strData, 6)
+        Call sub各項目定義変換処理(strData, C_アイテム)
 
         '基準日
         strData = Split(mXml画面定義.Xml基準日, ",")
-        Call sub各項目定義変換処理(strData, 7)
+        Call sub各項目定義変換処理(strData, C_基準日)
 
         '表3明細
         strData = Split(mXml画面定義.Xml表3明細, ",")
-        Call sub各項目定義変換処理(strData, 8)
+        Call sub各項目定義変換処理(strData, C_表3明細)
 
         '表3売上
         strData = Split(mXml画面定義.Xml表3売上, ",")
-        Call sub各項目定義変換処理(strData, 9)
+        Call sub各項目定義変換処理(strData, C_表3売上)
 
         '表3在庫
         strData = Split(mXml画面定義.Xml表3在庫, ",")
-        Call sub各項目定義変換処理(strData, 10)
+        Call sub各項目定義変換処理(strData, C_表3在庫)
 
         '表4明細
         strData = Split(mXml画面定義.Xml表4明細, ",")
-        Call sub各項目定義変換処理(strData, 11)
+        Call sub各項目定義変換処理(strData, C_表4明細)
 
         '表4売上
         strData = Split(mXml画面定義.Xml表4売上, ",")
-        Call sub各項目定義変換処理(strData, 12)
+        Call sub各項目定義変換処理(strData, C_表4売上)
 
         '表4在庫
         strData = Split(mXml画面定義.Xml表4在庫, ",")
-        Call sub各項目定義変換処理(strData, 13)
+        Call sub各項目定義変換処理(strData, C_表4在庫)
 
         '表4フォロー
         strData = Split(mXml画面定義.Xml表4フォロー, ",")
-        Call sub各項目定義変換処理(strData, 14)
+        Call sub各項目定義変換処理(strData, ColTable4Follow)
 
         '表5明細
         strData = Split(mXml画面定義.Xml表5明細, ",")
-        Call sub各項目定義変換処理(strData, 15)
+        Call sub各項目定義変換処理(strData, C_表5明細)
 
         '表5売上
         strData = Split(mXml画面定義.Xml表5売上, ",")
-        Call sub各項目定義変換処理(strData, 16)
+        Call sub各項目定義変換処理(strData, C_表5売上)
 
         '表5前在
         strData = Split(mXml画面定義.Xml表5前在, ",")
-        Call sub各項目定義変換処理(strData, 17)
+        Call sub各項目定義変換処理(strData, C_表5前在)
 
         '表5移動出
         strData = Split(mXml画面定義.Xml表5移動出, ",")
-        Call sub各項目定義変換処理(strData, 18)
+        Call sub各項目定義変換処理(strData, C_表5移動出)
 
         '表5移動入
         strData = Split(mXml画面定義.Xml表5移動入, ",")
-        Call sub各項目定義変換処理(strData, 19)
+        Call sub各項目定義変換処理(strData, C_表5移動入)
 
         '表5後在
         strData = Split(mXml画面定義.Xml表5後在, ",")
-        Call sub各項目定義変換処理(strData, 20)
+        Call sub各項目定義変換処理(strData, C_表5後在)
 
         '表7明細
         strData = Split(mXml画面定義.Xml表7明細, ",")
-        Call sub各項目定義変換処理(strData, 21)
+        Call sub各項目定義変換処理(strData, C_表7明細)
 
         '表7売上
         strData = Split(mXml画面定義.Xml表7売上, ",")
-        Call sub各項目定義変換処理(strData, 22)
+        Call sub各項目定義変換処理(strData, C_表7売上)
 
         '表7在庫
         strData = Split(mXml画面定義.Xml表7在庫, ",")
-        Call sub各項目定義変換処理(strData, 23)
+        Call sub各項目定義変換処理(strData, C_表7在庫)
 
         '表8明細
         strData = Split(mXml画面定義.Xml表8明細, ",")
-        Call sub各項目定義変換処理(strData, 24)
+        Call sub各項目定義変換処理(strData, C_表8明細)
 
         '表8売上
         strData = Split(mXml画面定義.Xml表8売上, ",")
-        Call sub各項目定義変換処理(strData, 25)
+        Call sub各項目定義変換処理(strData, C_表8売上)
 
         '表8在庫
         strData = Split(mXml画面定義.Xml表8在庫, ",")
-        Call sub各項目定義変換処理(strData, 26)
+        Call sub各項目定義変換処理(strData, C_表8在庫)
 
         '表8フォロー
         strData = Split(mXml画面定義.Xml表8フォロー, ",")
-        Call sub各項目定義変換処理(strData, 27)
+        Call sub各項目定義変換処理(strData, ColTable8Follow)
 
         '表9明細
         strData = Split(mXml画面定義.Xml表9明細, ",")
-        Call sub各項目定義変換処理(strData, 28)
+        Call sub各項目定義変換処理(strData, C_表9明細)
 
         '表9売上
         strData = Split(mXml画面定義.Xml表9売上, ",")
-        Call sub各項目定義変換処理(strData, 29)
+        Call sub各項目定義変換処理(strData, C_表9売上)
 
         '表9前在
         strData = Split(mXml画面定義.Xml表9前在, ",")
-        Call sub各項目定義変換処理(strData, 30)
+        Call sub各項目定義変換処理(strData, C_表9前在)
 
         '表9移動出
         strData = Split(mXml画面定義.Xml表9移動出, ",")
-        Call sub各項目定義変換処理(strData, 31)
+        Call sub各項目定義変換処理(strData, C_表9移動出)
 
         '表9移動入
         strData = Split(mXml画面定義.Xml表9移動入, ",")
-        Call sub各項目定義変換処理(strData, 32)
+        Call sub各項目定義変換処理(strData, C_表9移動入)
 
         '表9後在
         strData = Split(mXml画面定義.Xml表9後在, ",")
-        Call sub各項目定義変換処理(strData, 33)
+        Call sub各項目定義変換処理(strData, C_表9後在)
 
         'ラジオボタン定義変換処理
         '売上期間
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
-        Call subラジオボックス定義変換処理(strData, 1)
+        Call subラジオボックス定義変換処理(strData, RadioOne)
 
 
         'プリンタ名設定

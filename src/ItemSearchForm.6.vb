@@ -132,8 +132,8 @@ Partial Public Class mFrmSK5017
         Dim frmブランド選択 As Frmメーカー選択.mFrmメーカー選択
 
         'ｶｽﾀﾑｺﾝﾎﾞﾎﾞｯｸｽでなければ、終了
-        If (gudt項目Data(3).mintFlag <> 10) And _
-           (gudt項目Data(3).mintFlag <> 11) Then
+        If (gudt項目Data(C_ブランド).mintFlag <> 10) And _
+           (gudt項目Data(C_ブランド).mintFlag <> 11) Then
             Exit Sub
         End If
 
@@ -143,7 +143,7 @@ Partial Public Class mFrmSK5017
         With frmブランド選択
 
             .gobjcommDB = gobjCommDB
-            .mintメーカー選択 = gudt項目Data(3).mintFlag
+            .mintメーカー選択 = gudt項目Data(C_ブランド).mintFlag
             ' Asterisks and colons are stripped from the label caption. For example, "*ブランド:"
             ' becomes "ブランド".
             .mstr名称 = Replace(Replace(Me.lblブランド.Text, "*", ""), ":", "")
@@ -151,8 +151,8 @@ Partial Public Class mFrmSK5017
             .mintGroup_E = 9999
             ' The brand initial values are Long but are passed with CInt, so they must fit in
             ' Integer range or an overflow is thrown.
-            .mintmaker_S = CInt(gudt項目Data(3).mlngInitFrom)
-            .mintmaker_E = CInt(gudt項目Data(3).mlngInitTo)
+            .mintmaker_S = CInt(gudt項目Data(C_ブランド).mlngInitFrom)
+            .mintmaker_E = CInt(gudt項目Data(C_ブランド).mlngInitTo)
 
             .ShowDialog()
             If .mblnOutFlag Then
@@ -183,7 +183,7 @@ Partial Public Class mFrmSK5017
     '返り値    : 品番名称
     '========================================================================================
     Public Function fncHINBAN_Nm_Get(ByVal intMaker As Integer, ByVal strCd As String) As String
-        Dim strcomment As String = Nothing
+        Dim strNm As String = Nothing
 
         With gobjHinban
             .mintKAISYA = gintIni会社
@@ -193,11 +193,11 @@ Partial Public Class mFrmSK5017
             ' When the check fails the name stays Nothing, which clears any label it is assigned
             ' to.
             If .Fnc品番_Check Then
-                strcomment = .mstrHINBAN_NM
+                strNm = .mstrHINBAN_NM
             End If
         End With
 
-        Return (strcomment)
+        Return (strNm)
     End Function
 
     
@@ -225,7 +225,7 @@ Partial Public Class mFrmSK5017
             ' An empty box falls back to the configured initial part number and its name. It is
             ' still flagged with gblnErr_On.
             If txt品番From.Text = vbNullString Then
-                txt品番From.Text = gudt項目Data(4).mstrInitFrom
+                txt品番From.Text = gudt項目Data(C_品番).mstrInitFrom
                 Me.lbl品番From.Text = fncHINBAN_Nm_Get(CInt(Val(Me.txtブランドFrom.Text)), txt品番From.Text)
                 gblnErr_On = True
             Else
@@ -296,7 +296,7 @@ Partial Public Class mFrmSK5017
            Not txt品番To.NnsErrValue Then
 
             If txt品番To.Text = vbNullString Then
-                txt品番To.Text = gudt項目Data(4).mstrInitTo
+                txt品番To.Text = gudt項目Data(C_品番).mstrInitTo
                 ' Unlike the From box, this uses CInt on the brand To box, so that box must be
                 ' numeric on both paths.
                 Me.lbl品番To.Text = fncHINBAN_Nm_Get(CInt(Me.txtブランドTo.Text), txt品番To.Text)
@@ -317,7 +317,7 @@ Partial Public Class mFrmSK5017
 
         ' A copy is requested only when the copy flag is 1, on Enter or Home, and when the part
         ' number is not "0". The LostFocus handler performs the copy.
-        If gudt項目Data(4).mintCopyFlag = 1 Then
+        If gudt項目Data(C_品番).mintCopyFlag = 1 Then
             If e.KeyCode = Keys.Enter Or _
                e.KeyCode = Keys.Home Then
                 'Fromからtoにコピー
@@ -339,7 +339,7 @@ Partial Public Class mFrmSK5017
                         Handles lbl品番.MouseClick
 
         ' The tag and its handling apply only when the To box is not shown for this entry.
-        If gudt項目Data(4).mintToTxtFlag <> 1 Then
+        If gudt項目Data(C_品番).mintToTxtFlag <> 1 Then
             Me.txt品番From.Focus()
             Me.ActiveControl.Tag = 16
             subタグ処理()
@@ -393,19 +393,19 @@ Partial Public Class mFrmSK5017
     '========================================================================================
     '機能      : 季節 名称取得
     '========================================================================================
-    Public Function fncKisetu_Nm_Get(ByVal intCd As Long) As String
+    Public Function fncKisetu_Nm_Get(ByVal lngCd As Long) As String
         Dim dr As DataRow
         Dim objDataRowFind(0) As Object
         Dim strNm As String = Nothing
 
         ' The name is looked up only when the season flag is 1. In every other case the function
         ' returns Nothing.
-        If gudt項目Data(5).mintFlag <> 1 Then
+        If gudt項目Data(C_季節).mintFlag <> 1 Then
             Exit Function
 
         End If
 
-        objDataRowFind(0) = intCd
+        objDataRowFind(0) = lngCd
 
         ' Find needs a primary key on SeasonTable, or it throws. An unknown code gives Nothing, so
         ' the label is cleared.
@@ -442,7 +442,7 @@ Partial Public Class mFrmSK5017
             If txt季節From.Text = vbNullString Then
                 ' An empty From box is refilled with the initial season before its name is looked
                 ' up.
-                txt季節From.Text = CStr(gudt項目Data(5).mlngInitFrom)
+                txt季節From.Text = CStr(gudt項目Data(C_季節).mlngInitFrom)
                 Me.lbl季節From.Text = fncKisetu_Nm_Get(CInt(Me.txt季節From.Text))
                 gblnErr_On = True
 
@@ -489,7 +489,7 @@ Partial Public Class mFrmSK5017
             If txt季節To.Text = vbNullString Then
                 ' An empty To box is refilled with the initial value, and the range check below
                 ' still runs on it.
-                txt季節To.Text = CStr(gudt項目Data(5).mlngInitTo)
+                txt季節To.Text = CStr(gudt項目Data(C_季節).mlngInitTo)
                 Me.lbl季節To.Text = fncKisetu_Nm_Get(CInt(Me.txt季節To.Text))
                 gblnErr_On = True
 
@@ -529,7 +529,7 @@ Partial Public Class mFrmSK5017
                                 Handles txt季節From.KeyDown
 
 
-        If gudt項目Data(5).mintCopyFlag = 1 Then
+        If gudt項目Data(C_季節).mintCopyFlag = 1 Then
             If e.KeyCode = Keys.Enter Then
 
                 If txt季節From.Text = vbNullString Then
@@ -552,12 +552,12 @@ Partial Public Class mFrmSK5017
                         ByVal e As System.Windows.Forms.MouseEventArgs) _
               Handles lbl季節.MouseClick
 
-        If gudt項目Data(5).mintFlag = 10 Or _
-           gudt項目Data(5).mintFlag = 11 Then
+        If gudt項目Data(C_季節).mintFlag = 10 Or _
+           gudt項目Data(C_季節).mintFlag = 11 Then
             '複数選択
             Exit Sub
         End If
-        If gudt項目Data(5).mintToTxtFlag = 0 Then
+        If gudt項目Data(C_季節).mintToTxtFlag = 0 Then
             Me.txt季節From.Focus()
             Me.ActiveControl.Tag = 37
             subタグ処理()
@@ -591,8 +591,8 @@ Partial Public Class mFrmSK5017
                       Handles cbo季節From.DropDownClosed
 
         ' The combo is put back 1 pixel right of the text box, with the size saved when it opened.
-        Me.cbo季節From.SetBounds(CInt(txt季節From.Left + _
-                                      txt季節From.Width + 1), _
+        Me.cbo季節From.SetBounds(txt季節From.Left + _
+                                      txt季節From.Width + 1, _
                                       txt季節From.Top, _
                                       intSaveComboBoxWidth, _
                                       intSaveComboBoxHeight)
@@ -623,8 +623,8 @@ Partial Public Class mFrmSK5017
                                          ByVal e As System.EventArgs) _
                                Handles cbo季節To.DropDownClosed
 
-        Me.cbo季節To.SetBounds(CInt(txt季節To.Left + _
-                                     txt季節To.Width + 1), _
+        Me.cbo季節To.SetBounds(txt季節To.Left + _
+                                     txt季節To.Width + 1, _
                                      txt季節To.Top, _
                                      intSaveComboBoxWidth, _
                                      intSaveComboBoxHeight)
@@ -650,7 +650,7 @@ Partial Public Class mFrmSK5017
 
         ' Picking from the list copies to To at once when the copy flag is 1. Typing in the text
         ' box copies only after Enter.
-        If gudt項目Data(5).mintCopyFlag = 1 Then
+        If gudt項目Data(C_季節).mintCopyFlag = 1 Then
             'FromからToにコピー
             Me.txt季節To.Text = Me.txt季節From.Text
             Me.lbl季節To.Text = Me.lbl季節From.Text
@@ -681,35 +681,35 @@ Partial Public Class mFrmSK5017
     Private Sub sub画面初期化()
         ' The store range is reset only in this case. Otherwise the store boxes keep their current
         ' values.
-        If gintIni処理店舗 = 99999 Then
-            Me.txt店舗From.Text = Format(gudt項目Data(1).mlngInitFrom, "#0")
-            Me.txt店舗To.Text = Format(gudt項目Data(1).mlngInitTo, "#0")
+        If gintIni処理店舗 = C_AllTenpo Then
+            Me.txt店舗From.Text = Format(gudt項目Data(C_店舗).mlngInitFrom, "#0")
+            Me.txt店舗To.Text = Format(gudt項目Data(C_店舗).mlngInitTo, "#0")
             Me.lbl店舗From.Text = Nothing
             Me.lbl店舗To.Text = Nothing
         End If
-        Me.txt商品From.Text = Format(gudt項目Data(2).mlngInitFrom, "#0")
+        Me.txt商品From.Text = Format(gudt項目Data(C_商品).mlngInitFrom, "#0")
         Me.lbl商品From.Text = Nothing
-        Me.txt商品To.Text = Format(gudt項目Data(2).mlngInitTo, "#0")
+        Me.txt商品To.Text = Format(gudt項目Data(C_商品).mlngInitTo, "#0")
         Me.lbl商品To.Text = Nothing
 
-        Me.txtブランドFrom.Text = Format(gudt項目Data(3).mlngInitFrom, "#0")
+        Me.txtブランドFrom.Text = Format(gudt項目Data(C_ブランド).mlngInitFrom, "#0")
         Me.lblブランドFrom.Text = Nothing
-        Me.txtブランドTo.Text = Format(gudt項目Data(3).mlngInitTo, "#0")
+        Me.txtブランドTo.Text = Format(gudt項目Data(C_ブランド).mlngInitTo, "#0")
         Me.lblブランドTo.Text = Nothing
 
-        Me.txt品番From.Text = gudt項目Data(4).mstrInitFrom.Trim
+        Me.txt品番From.Text = gudt項目Data(C_品番).mstrInitFrom.Trim
         Me.lbl品番From.Text = Nothing
-        Me.txt品番To.Text = gudt項目Data(4).mstrInitTo.Trim
+        Me.txt品番To.Text = gudt項目Data(C_品番).mstrInitTo.Trim
         Me.lbl品番To.Text = Nothing
 
-        Me.txt季節From.Text = Format(gudt項目Data(5).mlngInitFrom, "#0")
+        Me.txt季節From.Text = Format(gudt項目Data(C_季節).mlngInitFrom, "#0")
         Me.lbl季節From.Text = Nothing
-        Me.txt季節To.Text = Format(gudt項目Data(5).mlngInitTo, "#0")
+        Me.txt季節To.Text = Format(gudt項目Data(C_季節).mlngInitTo, "#0")
         Me.lbl季節To.Text = Nothing
 
-        Me.txtアイテムFrom.Text = Format(gudt項目Data(6).mlngInitFrom, "#0")
+        Me.txtアイテムFrom.Text = Format(gudt項目Data(C_アイテム).mlngInitFrom, "#0")
         Me.lblアイテムFrom.Text = Nothing
-        Me.txtアイテムTo.Text = Format(gudt項目Data(6).mlngInitTo, "#0")
+        Me.txtアイテムTo.Text = Format(gudt項目Data(C_アイテム).mlngInitTo, "#0")
         Me.lblアイテムTo.Text = Nothing
 
         Me.rbn1_2.Checked = True
@@ -727,11 +727,11 @@ Partial Public Class mFrmSK5017
 
         '-------------------------------
 
-        Me.CntFP.mcntFPintF_FUNC(1) = True
-        Me.CntFP.mcntFPintF_FUNC(3) = True
-        Me.CntFP.mcntFPintF_FUNC(12) = True
-        Me.CntFP.mcntFPintF_FUNC(13) = True
-        Me.CntFP.mcntFPintF_FUNC(17) = True
+        Me.CntFP.mcntFPintF_FUNC(F終了) = True
+        Me.CntFP.mcntFPintF_FUNC(F中止) = True
+        Me.CntFP.mcntFPintF_FUNC(F表示) = True
+        Me.CntFP.mcntFPintF_FUNC(F担当) = True
+        Me.CntFP.mcntFPintF_FUNC(F設定) = True
 
         Me.CntFP.mcntFPstrMsg = ""
         'ファンクションラインの表示

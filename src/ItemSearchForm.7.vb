@@ -35,7 +35,7 @@ Partial Public Class mFrmSK5017
 
         ' Slot 1 of gudt項目Data is the store item. Slots 1 to 7 map one-to-one to the items
         ' below, so the configuration must fill them in this order.
-        i = 1
+        i = C_店舗
 
         'USER.INIの
         '[SK5017]項目　店舗　表示フラグが0以外の時
@@ -55,7 +55,7 @@ Partial Public Class mFrmSK5017
                 ' When gintIni処理店舗 is 99999 and the flag is 10 or 11, only the name label is
                 ' shown and no input box is. Any other flag value, or any other gintIni処理店舗,
                 ' falls to the input layout below.
-                If gintIni処理店舗 = 99999 And _
+                If gintIni処理店舗 = C_AllTenpo And _
                     (gudt項目Data(i).mintFlag = 10 Or gudt項目Data(i).mintFlag = 11) Then
                     '群の場合
 
@@ -93,7 +93,7 @@ Partial Public Class mFrmSK5017
                     cbo店舗From.Visible = True
 
                     'タテ積み表示
-                    If CBool(gudt項目Data(i).mintToTxtFlag) And gintIni処理店舗 = 99999 Then
+                    If CBool(gudt項目Data(i).mintToTxtFlag) And gintIni処理店舗 = C_AllTenpo Then
 
                         '「から」ラベル
                         lbl店舗から.Top = gudt項目Data(i).mintPosY
@@ -165,7 +165,7 @@ Partial Public Class mFrmSK5017
         lbl商品To.Visible = False
 
         ' Slot 2 is the product item.
-        i = 2
+        i = C_商品
 
         'USER.INIの
         '[SK5017]項目　商品　表示フラグが0以外の時
@@ -258,7 +258,7 @@ Partial Public Class mFrmSK5017
         lblブランドTo.Visible = False
 
         ' Slot 3 is the brand item.
-        i = 3
+        i = C_ブランド
 
         'USER.INIの 
         '[SK5017]項目　ブランド　表示フラグが0以外の時 
@@ -357,7 +357,7 @@ Partial Public Class mFrmSK5017
         lbl品番To.Visible = False
 
         ' Slot 4 is the part number item.
-        i = 4
+        i = C_品番
 
         'USER.INIの
         '[SK5017]項目　品番　表示フラグが0以外の時
@@ -451,7 +451,7 @@ Partial Public Class mFrmSK5017
         lbl季節To.Visible = False
 
         ' Slot 5 is the season item.
-        i = 5
+        i = C_季節
 
         'USER.INIの
         '[SK5017]項目　季節　表示フラグが0以外の時
@@ -557,7 +557,7 @@ Partial Public Class mFrmSK5017
         lblアイテムTo.Visible = False
 
         ' Slot 6 is the item field.
-        i = 6
+        i = C_アイテム
 
         'USER.INIの
         '[SK5017]項目　アイテム　表示フラグが0以外の時
@@ -653,7 +653,7 @@ Partial Public Class mFrmSK5017
         txt基準日.Visible = False
 
         ' Slot 7 is the base-date item.
-        i = 7
+        i = C_基準日
 
         'USER.INIの
         '[SK5017]項目　基準日　表示フラグが0以外の時
@@ -683,7 +683,7 @@ Partial Public Class mFrmSK5017
 
         End With
         ' 揃え
-        i = 1
+        i = RadioOne
         ' The sort group and its three buttons are hidden first. They are shown only if the
         ' radio configuration enables them.
         gbox_rbn_1.Visible = False

@@ -52,17 +52,17 @@ Partial Public Class mFrmSK5017
         Dim w_Tag As Integer = gintTag
 
         If w_Tag = Me.txt店舗From.TabIndex OrElse w_Tag = Me.txt店舗To.TabIndex Then
-            intKoumoku = 1
+            intKoumoku = C_店舗
         ElseIf w_Tag = Me.txt商品From.TabIndex OrElse w_Tag = Me.txt商品To.TabIndex Then
-            intKoumoku = 2
+            intKoumoku = C_商品
         ElseIf w_Tag = Me.txtブランドFrom.TabIndex OrElse w_Tag = Me.txtブランドTo.TabIndex Then
-            intKoumoku = 3
+            intKoumoku = C_ブランド
         ElseIf w_Tag = Me.txt品番From.TabIndex OrElse w_Tag = Me.txt品番To.TabIndex Then
-            intKoumoku = 4
+            intKoumoku = C_品番
         ElseIf w_Tag = Me.txt季節From.TabIndex OrElse w_Tag = Me.txt季節To.TabIndex Then
-            intKoumoku = 5
+            intKoumoku = C_季節
         ElseIf w_Tag = Me.txtアイテムFrom.TabIndex OrElse w_Tag = Me.txtアイテムTo.TabIndex Then
-            intKoumoku = 6
+            intKoumoku = C_アイテム
         End If
 
         ' A Home code of 0 or below means the field has no picker.
@@ -81,7 +81,7 @@ Partial Public Class mFrmSK5017
         Dim intSubCD1 As Integer
         Dim w_intHomeKey As Integer
 
-        If intKoumoku = 91 Then
+        If intKoumoku = C_担当者変更 Then
             w_intHomeKey = 14
         Else
             w_intHomeKey = gudt項目Data(intKoumoku).mintHome
@@ -125,20 +125,20 @@ Partial Public Class mFrmSK5017
             ' the filter is fixed to the From brand alone. Otherwise the From..To range applies.
             ' An empty box counts as 0, and To is read only when its box is in use.
             If w_intHomeKey = 30 Then
-                If gudt項目Data(3).mintFlag = 0 Then
+                If gudt項目Data(C_ブランド).mintFlag = 0 Then
                     .mblnInCond1_Flag = True
-                    .mstrInCond1_Name = Replace(gudt項目Data(3).mstrName, "*", "")
+                    .mstrInCond1_Name = Replace(gudt項目Data(C_ブランド).mstrName, "*", "")
                     .mlngInCond1_From = 0
                     .mlngInCond1_To = 999999999
                 Else
-                    If gudt項目Data(3).mintToTxtFlag = 0 OrElse CInt(Val(txtブランドFrom.Text)) = CInt(Val(txtブランドTo.Text)) Then
+                    If gudt項目Data(C_ブランド).mintToTxtFlag = 0 OrElse CInt(Val(txtブランドFrom.Text)) = CInt(Val(txtブランドTo.Text)) Then
                         .mblnInCond1_Flag = False
-                        .mstrInCond1_Name = Replace(gudt項目Data(3).mstrName, "*", "")
+                        .mstrInCond1_Name = Replace(gudt項目Data(C_ブランド).mstrName, "*", "")
                         .mlngInCond1_From = CInt(Val(txtブランドFrom.Text))
                         .mlngInCond1_To = CInt(Val(txtブランドFrom.Text))
                     Else
                         .mblnInCond1_Flag = True
-                        .mstrInCond1_Name = Replace(gudt項目Data(3).mstrName, "*", "")
+                        .mstrInCond1_Name = Replace(gudt項目Data(C_ブランド).mstrName, "*", "")
                         .mlngInCond1_From = CInt(Val(txtブランドFrom.Text))
                         .mlngInCond1_To = CInt(Val(txtブランドTo.Text))
                     End If
@@ -172,7 +172,7 @@ Partial Public Class mFrmSK5017
 
                             Me.txt店舗From.Text = Format(.mlngOutCD, "#0")
                             Me.lbl店舗From.Text = .mstrOutNM
-                            If gudt項目Data(1).mintCopyFlag = 1 Then
+                            If gudt項目Data(C_店舗).mintCopyFlag = 1 Then
                                 Me.txt店舗To.Text = Me.txt店舗From.Text
                                 Me.lbl店舗To.Text = Me.lbl店舗From.Text
                             End If
@@ -198,7 +198,7 @@ Partial Public Class mFrmSK5017
 
                             Me.txt商品From.Text = Format(.mlngOutCD, "#0")
                             Me.lbl商品From.Text = .mstrOutNM
-                            If gudt項目Data(2).mintCopyFlag = 1 Then
+                            If gudt項目Data(C_商品).mintCopyFlag = 1 Then
                                 Me.txt商品To.Text = Me.txt商品From.Text
                                 Me.lbl商品To.Text = Me.lbl商品From.Text
                             End If
@@ -220,7 +220,7 @@ Partial Public Class mFrmSK5017
 
                             Me.txtブランドFrom.Text = Format(.mlngOutCD, "#0")
                             Me.lblブランドFrom.Text = .mstrOutNM
-                            If gudt項目Data(3).mintCopyFlag = 1 Then
+                            If gudt項目Data(C_ブランド).mintCopyFlag = 1 Then
                                 Me.txtブランドTo.Text = Me.txtブランドFrom.Text
                                 Me.lblブランドTo.Text = Me.lblブランドFrom.Text
                             End If
@@ -244,7 +244,7 @@ Partial Public Class mFrmSK5017
                             Me.txtブランドFrom.Text = Format(.mlngOutCD, "#0")
                             Me.txt品番From.Text = .mstrOutCD
                             Me.lbl品番From.Text = .mstrOutNM
-                            If gudt項目Data(4).mintCopyFlag = 1 Then
+                            If gudt項目Data(C_品番).mintCopyFlag = 1 Then
                                 Me.txt品番To.Text = Me.txt品番From.Text
                                 Me.lbl品番To.Text = Me.lbl品番From.Text
                             End If
@@ -268,7 +268,7 @@ Partial Public Class mFrmSK5017
 
                             Me.txt季節From.Text = Format(.mlngOutCD, "#0")
                             Me.lbl季節From.Text = .mstrOutNM
-                            If gudt項目Data(5).mintCopyFlag = 1 Then
+                            If gudt項目Data(C_季節).mintCopyFlag = 1 Then
                                 Me.txt季節To.Text = Me.txt季節From.Text
                                 Me.lbl季節To.Text = Me.lbl季節From.Text
                             End If
@@ -289,7 +289,7 @@ Partial Public Class mFrmSK5017
 
                             Me.txtアイテムFrom.Text = Format(.mlngOutCD, "#0")
                             Me.lblアイテムFrom.Text = .mstrOutNM
-                            If gudt項目Data(6).mintCopyFlag = 1 Then
+                            If gudt項目Data(C_アイテム).mintCopyFlag = 1 Then
                                 Me.txtアイテムTo.Text = Me.txtアイテムFrom.Text
                                 Me.lblアイテムTo.Text = Me.lblアイテムFrom.Text
                             End If
@@ -299,7 +299,7 @@ Partial Public Class mFrmSK5017
 
                         ' Field 91 has no text box; its result goes to CntHP slots 8 and 9.
                         Case Else
-                            If intKoumoku = 91 Then
+                            If intKoumoku = C_担当者変更 Then
                                 CntHP.mcntHP_NAME(8) = Format(.mlngOutCD, "#0")
                                 CntHP.mcntHP_NAME(9) = .mstrOutNM
                                 CntHP.mcntHP_Disp()
@@ -322,7 +322,7 @@ Partial Public Class mFrmSK5017
         Dim r As DataRow
         Dim strNm As String = ""
 
-        If gudt項目Data(3).mintFlag = 1 Then
+        If gudt項目Data(C_ブランド).mintFlag = 1 Then
             findValues(0) = intCd
             r = gdtbMaker.Rows.Find(findValues)
             If r Is Nothing Then Return strNm
@@ -387,7 +387,7 @@ Partial Public Class mFrmSK5017
 
             ' An empty To box takes the field's initial To value before the range check runs.
             If Me.txtブランドTo.Text = Nothing Then
-                Me.txtブランドTo.Text = CStr(gudt項目Data(3).mlngInitTo)
+                Me.txtブランドTo.Text = CStr(gudt項目Data(C_ブランド).mlngInitTo)
                 Me.lblブランドTo.Text = fncmaker_Nm_Get(CInt(Me.txtブランドTo.Text))
                 gblnErr_On = True
             Else
@@ -424,7 +424,7 @@ Partial Public Class mFrmSK5017
 
     Private Sub txtブランドFrom_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtブランドFrom.KeyDown
 
-        If gudt項目Data(3).mintCopyFlag = 1 Then
+        If gudt項目Data(C_ブランド).mintCopyFlag = 1 Then
             ' The brand box accepts Home as well as Return to arm the copy; the store box accepts
             ' only Return.
             If e.KeyCode = Keys.Return Or e.KeyCode = Keys.Home Then
@@ -440,10 +440,10 @@ Partial Public Class mFrmSK5017
 
         ' Flags 10 and 11 use free selection. Otherwise the label opens the picker only when the
         ' To box is not in use.
-        If gudt項目Data(3).mintFlag = 10 Or gudt項目Data(3).mintFlag = 11 Then
+        If gudt項目Data(C_ブランド).mintFlag = 10 Or gudt項目Data(C_ブランド).mintFlag = 11 Then
             Subブランド自由選択()
         Else
-            If gudt項目Data(3).mintToTxtFlag = 0 Then
+            If gudt項目Data(C_ブランド).mintToTxtFlag = 0 Then
                 ' The brand box takes the focus, so its picker opens and fills it.
                 Me.txtブランドFrom.Focus()
                 Me.ActiveControl.Tag = 15
@@ -513,7 +513,7 @@ Partial Public Class mFrmSK5017
         drwFound = gdtbMaker.Rows(Me.cboブランドFrom.SelectedIndex)
         Me.txtブランドFrom.Text = Format(CInt(drwFound.Item("CD")), "#0")
         Me.lblブランドFrom.Text = CStr(drwFound.Item("NM"))
-        If gudt項目Data(3).mintCopyFlag = 1 Then
+        If gudt項目Data(C_ブランド).mintCopyFlag = 1 Then
             Me.txtブランドTo.Text = Me.txtブランドFrom.Text
             Me.lblブランドTo.Text = Me.lblブランドFrom.Text
         End If
@@ -541,7 +541,7 @@ Partial Public Class mFrmSK5017
         Dim r As DataRow
         Dim strNm As String = ""
 
-        If gudt項目Data(1).mintFlag > 0 Then
+        If gudt項目Data(C_店舗).mintFlag > 0 Then
             findValues(0) = intCd
             r = gdtbTenpo.Rows.Find(findValues)
             If r Is Nothing Then Return strNm
@@ -567,7 +567,7 @@ Partial Public Class mFrmSK5017
 
             ' An empty From box takes the field's initial From value.
             If Me.txt店舗From.Text = Nothing Then
-                Me.txt店舗From.Text = CStr(gudt項目Data(1).mlngInitFrom)
+                Me.txt店舗From.Text = CStr(gudt項目Data(C_店舗).mlngInitFrom)
                 Me.lbl店舗From.Text = fncTenpo_Nm_Get(CInt(Me.txt店舗From.Text))
                 gblnErr_On = True
             Else
@@ -599,7 +599,7 @@ Partial Public Class mFrmSK5017
         If gblnChk_Cancel = False And Me.txt店舗To.NnsErrValue = False Then
 
             If Me.txt店舗To.Text = Nothing Then
-                Me.txt店舗To.Text = CStr(gudt項目Data(1).mlngInitTo)
+                Me.txt店舗To.Text = CStr(gudt項目Data(C_店舗).mlngInitTo)
                 Me.lbl店舗To.Text = fncTenpo_Nm_Get(CInt(Me.txt店舗To.Text))
                 Me.txt店舗To.Focus()
                 gblnErr_On = True
@@ -632,7 +632,7 @@ Partial Public Class mFrmSK5017
 
     Private Sub txt店舗From_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txt店舗From.KeyDown
 
-        If gudt項目Data(1).mintCopyFlag = 1 Then
+        If gudt項目Data(C_店舗).mintCopyFlag = 1 Then
             If e.KeyCode = Keys.Return Then
                 If Me.txt店舗From.Text = Nothing Then Exit Sub
                 If Me.txt店舗From.Text = "0" Then Exit Sub
@@ -645,12 +645,12 @@ Partial Public Class mFrmSK5017
     Private Sub lbl店舗_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lbl店舗.MouseClick
 
         ' The store label reacts only when gintIni処理店舗 is 99999.
-        If gintIni処理店舗 = 99999 Then
+        If gintIni処理店舗 = C_AllTenpo Then
 
-            If gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11 Then
+            If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then
                 Sub店舗自由選択()
             Else
-                If gudt項目Data(1).mintToTxtFlag = 0 Then
+                If gudt項目Data(C_店舗).mintToTxtFlag = 0 Then
                     Me.txt店舗From.Focus()
                     Me.ActiveControl.Tag = 1
                     subタグ処理()

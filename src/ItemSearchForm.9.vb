@@ -19,7 +19,7 @@ Partial Public Class mFrmSK5017
             lbl店舗From.Text = .Item("NM")
             ' In store copy mode, picking a From store also sets To, so the range becomes that
             ' single store.
-            If gudt項目Data(1).mintCopyFlag = 1 Then            '複写モードON
+            If gudt項目Data(C_店舗).mintCopyFlag = 1 Then            '複写モードON
                 txt店舗To.Text = txt店舗From.Text
                 lbl店舗To.Text = lbl店舗From.Text
             End If
@@ -41,19 +41,19 @@ Partial Public Class mFrmSK5017
     ''' returns with mblnOutFlag set, lists the chosen store names.
     ''' </summary>
     Sub Sub店舗自由選択()
-        Dim lngcnt As Integer
+        Dim intCnt As Integer
         Dim Ret As Boolean
         Dim intTenpoCnt As Integer
         Dim strTENNO As String
         Dim strTenpo As String
         With gFrm店舗選択
             .gobjcommDB = gobjCommDB
-            .mint店舗選択 = gudt項目Data(1).mintFlag
+            .mint店舗選択 = gudt項目Data(C_店舗).mintFlag
             ' Drops "*" and ":" from the label before passing it as the name, so "*店舗:" becomes
             ' "店舗".
             .mstr名称 = Replace(Replace(lbl店舗.Text, "*", ""), ":", "")
-            .mintTenpo_S = gudt項目Data(1).mlngInitFrom
-            .mintTenpo_E = gudt項目Data(1).mlngInitTo
+            .mintTenpo_S = gudt項目Data(C_店舗).mlngInitFrom
+            .mintTenpo_E = gudt項目Data(C_店舗).mlngInitTo
             .gobjcommDB.mbln起動終了No_Log = True
             .ShowDialog()
             If .mblnOutFlag = True Then
@@ -61,12 +61,12 @@ Partial Public Class mFrmSK5017
                 ' trailing comma, for example "A店,B店,".
                 strTENNO = Nothing
                 strTenpo = Nothing
-                For lngcnt = 0 To .mintTenpo_Max - 1
-                    If .mudtTENPO_SET(lngcnt).blnTSEL = True Then
-                        strTENNO = strTENNO & Format(.mudtTENPO_SET(lngcnt).intCd, "#0") & ","
-                        strTenpo = strTenpo & .mudtTENPO_SET(lngcnt).strTNM.Trim & ","
+                For intCnt = 0 To .mintTenpo_Max - 1
+                    If .mudtTENPO_SET(intCnt).blnTSEL = True Then
+                        strTENNO = strTENNO & Format(.mudtTENPO_SET(intCnt).intCd, "#0") & ","
+                        strTenpo = strTenpo & .mudtTENPO_SET(intCnt).strTNM.Trim & ","
                     End If
-                Next lngcnt
+                Next intCnt
                 lbl店舗名群.Text = strTenpo
             End If
             ' Focus moves to the product field whether or not stores were chosen.
@@ -82,7 +82,7 @@ Partial Public Class mFrmSK5017
         Dim strNm As String = Nothing
         Dim Key(0) As Object
         Dim FR As DataRow
-        If gudt項目Data(6).mintFlag > 0 Then
+        If gudt項目Data(C_アイテム).mintFlag > 0 Then
             Key(0) = intCd
             FR = gdtbBumon.Rows.Find(Key)
             If FR Is Nothing = False Then
@@ -106,7 +106,7 @@ Partial Public Class mFrmSK5017
         If gblnChk_Cancel = False And txtアイテムFrom.NnsErrValue = False Then
             ' An empty box is refilled with the initial From code and flagged through gblnErr_On.
             If txtアイテムFrom.Text = Nothing Then
-                txtアイテムFrom.Text = CStr(gudt項目Data(6).mlngInitFrom)
+                txtアイテムFrom.Text = CStr(gudt項目Data(C_アイテム).mlngInitFrom)
                 lblアイテムFrom.Text = fncBumon_Nm_Get(CInt(txtアイテムFrom.Text))
                 gblnErr_On = True
             Else
@@ -139,7 +139,7 @@ Partial Public Class mFrmSK5017
         If gblnChk_Cancel = False And txtアイテムTo.NnsErrValue = False Then
             If txtアイテムTo.Text = Nothing Then
                 ' An empty box is refilled with the initial To code.
-                txtアイテムTo.Text = CStr(gudt項目Data(6).mlngInitTo)
+                txtアイテムTo.Text = CStr(gudt項目Data(C_アイテム).mlngInitTo)
                 lblアイテムTo.Text = fncBumon_Nm_Get(CInt(txtアイテムTo.Text))
                 gblnErr_On = True
             Else
@@ -169,7 +169,7 @@ Partial Public Class mFrmSK5017
     End Sub
 
     Private Sub txtアイテムFrom_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtアイテムFrom.KeyDown
-        If gudt項目Data(6).mintCopyFlag = 1 Then
+        If gudt項目Data(C_アイテム).mintCopyFlag = 1 Then
             '複写モードON
             If (e.KeyCode = Keys.Enter) Or (e.KeyCode = Keys.Home) Then
                 If txtアイテムFrom.Text = Nothing Then Exit Sub
@@ -183,8 +183,8 @@ Partial Public Class mFrmSK5017
     End Sub
     Private Sub lblアイテム_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblアイテム.MouseClick
         ' Label click does nothing when the item flag is 10 or 11.
-        If (gudt項目Data(6).mintFlag = 10) Or (gudt項目Data(6).mintFlag = 11) Then Exit Sub
-        If gudt項目Data(6).mintToTxtFlag = 0 Then
+        If (gudt項目Data(C_アイテム).mintFlag = 10) Or (gudt項目Data(C_アイテム).mintFlag = 11) Then Exit Sub
+        If gudt項目Data(C_アイテム).mintToTxtFlag = 0 Then
             ' The item box takes the focus and is tagged 11 before subタグ処理 runs.
             txtアイテムFrom.Focus()
             ActiveControl.Tag = 11
@@ -233,7 +233,7 @@ Partial Public Class mFrmSK5017
             txtアイテムFrom.Text = Format(CInt(.Item("CD")), "#0")
             lblアイテムFrom.Text = .Item("NM")
             '複写モードON
-            If gudt項目Data(6).mintCopyFlag = 1 Then
+            If gudt項目Data(C_アイテム).mintCopyFlag = 1 Then
                 txtアイテムTo.Text = txtアイテムFrom.Text
                 lblアイテムTo.Text = lblアイテムFrom.Text
             End If

@@ -35,8 +35,8 @@ Partial Public Class mFrmSK5017
 
 	Private mstrXml画面定義_File As String
 	''' <summary>
-	''' This field is Public and is not assigned in this file, so it stays Nothing until something
-	''' loads it. Callers must check it before use.
+	''' A structure; its string fields stay Nothing until subXml_画面定義_Read loads or builds the
+	''' definition.
 	''' </summary>
 	Public mXml画面定義 As XmlData
 	Private mTxtBox As NnsTextBox.NnsTextBox

@@ -26,8 +26,8 @@ Module ModSK5017_Main
     Public Const F設定 As Integer = 17
 
     ''' <summary>
-    ''' 91 lies outside the function-key range 0 to 24 that gFkey covers, so it cannot clash with a
-    ''' key code.
+    ''' Item number of the operator change (F13): beyond the screen items 1 to 33, it opens the
+    ''' operator picker and fills header slots 8 and 9.
     ''' </summary>
     Public Const C_担当者変更 As Integer = 91       ' 4.0 20061128 追加
 
@@ -103,7 +103,7 @@ Module ModSK5017_Main
     Public gstrIni端末名称 As String             'INIｺﾝﾄﾛｰﾙ_端末名
     Public glngIni担当者 As Long                'INIｺﾝﾄﾛｰﾙ_担当者
 
-    Public gintInt複数起動 As Integer            'INIｺﾝﾄﾛｰﾙ_起動ﾌｧｲﾙ指定
+    Public gintIni複数起動 As Integer            'INIｺﾝﾄﾛｰﾙ_起動ﾌｧｲﾙ指定
 
     Public gstrIniオラクル As String
 
