@@ -36,7 +36,7 @@ Partial Class Frm店別SKU別売上在庫数
         Me.mrs表7明細.MaxMRows = 1
         Me.mrs表7明細.Name = "mrs表7明細"
         Me.mrs表7明細.RowFooters.MaxMFooters = 1
-        Me.mrs表7明細.RowHeaders.AllowResize = CType(1, GrapeCity.Win.ElTabelle.DirectionMode)
+        Me.mrs表7明細.RowHeaders.AllowResize = GrapeCity.Win.ElTabelle.DirectionMode.Horizontal
         Me.mrs表7明細.RowHeaders.MaxMHeaders = 1
         Me.mrs表7明細.Size = New System.Drawing.Size(989, 482)
         Me.mrs表7明細.TabIndex = 34

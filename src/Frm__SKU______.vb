@@ -23,7 +23,7 @@ Public Class Frm店別SKU別売上在庫数
     Private Sub Frm店別SKU別売上在庫数_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(2)
-        ElseIf e.KeyCode >= 112 And e.KeyCode <= 135 Then
+        ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
             CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
         End If
     End Sub
@@ -41,7 +41,7 @@ Public Class Frm店別SKU別売上在庫数
     End Property
 
     Private Sub Frm店別SKU別売上在庫数_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim KA(0) As GrapeCity.Win.ElTabelle.MKeyAction
+        Dim AryMAction(0) As GrapeCity.Win.ElTabelle.MKeyAction
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
         ' Redraw stays off until the end of Shown, which also resets the wait cursor.
@@ -50,18 +50,18 @@ Public Class Frm店別SKU別売上在庫数
         mintCol = 0
 
         mrs表7明細.Visible = False
-        If gudt項目Data(21).mintFlag <> 0 Then
+        If gudt項目Data(C_表7明細).mintFlag <> 0 Then
             mrs表7明細.Visible = True
-            mrs表7明細.Top = gudt項目Data(21).mintPosY
-            mrs表7明細.Left = gudt項目Data(21).mintPosX
+            mrs表7明細.Top = gudt項目Data(C_表7明細).mintPosY
+            mrs表7明細.Left = gudt項目Data(C_表7明細).mintPosX
         End If
         mrs表7明細.CornerHeaders.SetColumnWidth(0, 100)
 
         '*** ｺﾋﾟﾝｸﾞ用 *************************************************
-        mobjTemplate = CType(mrs表7明細.Template, Template)
+        mobjTemplate = mrs表7明細.Template
         ' The editor of cell (0,0) is kept before the template is cut to one column, and every
         ' added cell pair reuses it.
-        mobjEditor = CType(mrs表7明細.Template.Cells(0, 0).Editor, GridEditor)
+        mobjEditor = mrs表7明細.Template.Cells(0, 0).Editor
         '**********************************************************
 
         mobjTemplate.ColumnHeaders.MaxColumns = 1
@@ -103,7 +103,7 @@ Public Class Frm店別SKU別売上在庫数
         ' Code 99999 with unit 10 or 11 takes every group ticked on the store selection screen.
         ' Otherwise only the group of the store in txt店舗From is used, and CType throws if that
         ' text is not numeric.
-        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+        If gintIni処理店舗 = C_AllTenpo And (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
             For jj = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
                 If gFrm店舗選択.mudtGROUP_SET(jj).blnGSEL Then
                     If mintGroup Is Nothing Then
@@ -174,15 +174,15 @@ Public Class Frm店別SKU別売上在庫数
         Next
 
 
-        KA(0) = CType(15, GrapeCity.Win.ElTabelle.MKeyAction)
-        mrs表7明細.Shortcuts.Add(Keys.Return, KA)
+        AryMAction(0) = GrapeCity.Win.ElTabelle.MKeyAction.EditStart
+        mrs表7明細.Shortcuts.Add(Keys.Return, AryMAction)
 
     End Sub
 
     Private Sub Frm店別色別売上在庫数_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim ii As Integer
 
-        gHeaderTitle = gudt項目Data(21).mstrMemo1.TrimEnd
+        gHeaderTitle = gudt項目Data(C_表7明細).mstrMemo1.TrimEnd
 
         CntHP.mcntHP_Init()
         CntHP.mcntHP_NAME(0) = gHeaderTitle
@@ -197,31 +197,31 @@ Public Class Frm店別SKU別売上在庫数
 
         CntFP.mcntFP_Init()
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F" & 1
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = Color.Black
-        CntFP.mcntFPintF_FUNC(3) = False
-        CntFP.mcntFPstrL_NAME(3) = "F" & 3
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = Color.LightPink
-        CntFP.mcntFPcolFColor(3) = Color.Red
-        CntFP.mcntFPintF_FUNC(10) = True
-        CntFP.mcntFPstrL_NAME(10) = "F" & 10
-        CntFP.mcntFPstrB_NAME(10) = "フォロー"
-        CntFP.mcntFPcolBColor(10) = ColorBStockFollow
-        CntFP.mcntFPcolFColor(10) = ColorFStockFollow
-        CntFP.mcntFPintF_FUNC(11) = True
-        CntFP.mcntFPstrL_NAME(11) = "F" & 11
-        CntFP.mcntFPstrB_NAME(11) = "店間移動"
-        CntFP.mcntFPcolBColor(11) = gcolB店間移動
-        CntFP.mcntFPcolFColor(11) = gcolF店間移動
-        CntFP.mcntFPintF_FUNC(12) = False
-        CntFP.mcntFPstrL_NAME(12) = "F" & 12
-        CntFP.mcntFPstrB_NAME(12) = "表示"
-        CntFP.mcntFPcolBColor(12) = gcolB表示
-        CntFP.mcntFPcolFColor(12) = gcolF表示
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = Color.Black
+        CntFP.mcntFPintF_FUNC(F中止) = False
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = Color.Red
+        CntFP.mcntFPintF_FUNC(FuncStockFollow) = True
+        CntFP.mcntFPstrL_NAME(FuncStockFollow) = "F" & FuncStockFollow
+        CntFP.mcntFPstrB_NAME(FuncStockFollow) = "フォロー"
+        CntFP.mcntFPcolBColor(FuncStockFollow) = ColorBStockFollow
+        CntFP.mcntFPcolFColor(FuncStockFollow) = ColorFStockFollow
+        CntFP.mcntFPintF_FUNC(F店間移動) = True
+        CntFP.mcntFPstrL_NAME(F店間移動) = "F" & F店間移動
+        CntFP.mcntFPstrB_NAME(F店間移動) = "店間移動"
+        CntFP.mcntFPcolBColor(F店間移動) = gcolB店間移動
+        CntFP.mcntFPcolFColor(F店間移動) = gcolF店間移動
+        CntFP.mcntFPintF_FUNC(F表示) = False
+        CntFP.mcntFPstrL_NAME(F表示) = "F" & F表示
+        CntFP.mcntFPstrB_NAME(F表示) = "表示"
+        CntFP.mcntFPcolBColor(F表示) = gcolB表示
+        CntFP.mcntFPcolFColor(F表示) = gcolF表示
 
         CntFP.cntsubFP_Disp(1)
 
@@ -249,9 +249,9 @@ Public Class Frm店別SKU別売上在庫数
         Dim ii, jj As Integer
 
         Select Case e
-            Case 1  ' 戻る
+            Case F終了  ' 戻る
                 Me.Close()
-            Case 3  '全クリア
+            Case F中止  '全クリア
                 mrs表7明細.Redraw = False
                 ' The grid is unbound while its table is edited; fnc明細集計 binds it again.
                 mrs表7明細.DataSource = Nothing
@@ -283,7 +283,7 @@ Public Class Frm店別SKU別売上在庫数
             Case 6 ' F6
             Case 7 ' F7
             Case 8 ' F8
-            Case 10 ' F10
+            Case FuncStockFollow ' F10
                 With gobjCommDB
                     If .FncGET_MSG(37, 37) = True Then
                         CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -293,16 +293,16 @@ Public Class Frm店別SKU別売上在庫数
 
                 '*** 変更 ********************************************************
                 Application.DoEvents()
-                Dim objFrm本部ｽｸﾗﾑﾌｫﾛｰ表 As New Frm本部SKU在庫ﾌｫﾛｰ表
-                objFrm本部ｽｸﾗﾑﾌｫﾛｰ表.ProSelRow = SelRow
-                objFrm本部ｽｸﾗﾑﾌｫﾛｰ表.ShowDialog()
-                objFrm本部ｽｸﾗﾑﾌｫﾛｰ表.Dispose()
-                objFrm本部ｽｸﾗﾑﾌｫﾛｰ表 = Nothing
+                Dim objFrm本部SKU在庫ﾌｫﾛｰ表 As New Frm本部SKU在庫ﾌｫﾛｰ表
+                objFrm本部SKU在庫ﾌｫﾛｰ表.ProSelRow = SelRow
+                objFrm本部SKU在庫ﾌｫﾛｰ表.ShowDialog()
+                objFrm本部SKU在庫ﾌｫﾛｰ表.Dispose()
+                objFrm本部SKU在庫ﾌｫﾛｰ表 = Nothing
                 '*******************************************************************
 
                 CntFP.mcntFPstrMsg = ""
                 CntFP.cntsubFP_Disp(5)
-            Case 11 ' F11
+            Case F店間移動 ' F11
                 With gobjCommDB
                     If .FncGET_MSG(37, 37) = True Then
                         CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -312,16 +312,16 @@ Public Class Frm店別SKU別売上在庫数
 
                 '*** 変更 ********************************************************
                 Application.DoEvents()
-                Dim objFrm店間スクラム移動表 As New Frm店間SKU移動表
-                objFrm店間スクラム移動表.ProSelRow = SelRow
-                objFrm店間スクラム移動表.ShowDialog()
-                objFrm店間スクラム移動表.Dispose()
-                objFrm店間スクラム移動表 = Nothing
+                Dim objFrm店間SKU移動表 As New Frm店間SKU移動表
+                objFrm店間SKU移動表.ProSelRow = SelRow
+                objFrm店間SKU移動表.ShowDialog()
+                objFrm店間SKU移動表.Dispose()
+                objFrm店間SKU移動表 = Nothing
                 '*******************************************************************
 
                 CntFP.mcntFPstrMsg = ""
                 CntFP.cntsubFP_Disp(5)
-            Case 12  '表示
+            Case F表示  '表示
                 mrs表7明細.Redraw = False
                 mrs表7明細.DataSource = Nothing
 
@@ -350,12 +350,12 @@ Public Class Frm店別SKU別売上在庫数
         Dim ii, jj, intCnt As Integer
         Dim intColor, intSize As Integer
         Dim intDateFrom, intDateTo As Integer
-        Dim strKey(2) As DataColumn
+        Dim dtcPrim(2) As DataColumn
         Dim objKey(2) As Object
         Dim lngKeySYOHNBak As Long
         Dim intKeyTENBak As Integer
-        Dim i店舗 As Integer
-        Dim user As Boolean
+        Dim int店舗 As Integer
+        Dim blnFind As Boolean
 
         intKeyTENBak = 0
         lngKeySYOHNBak = 0
@@ -404,7 +404,7 @@ Public Class Frm店別SKU別売上在庫数
             .gParaヒント(10).strHinto = " /*+ INDEX(zaitz zaitz_idx_1) */ "
 
             .gPara基本(26).blnWhereFlag = True
-            .gstrHINBANFrom = CType(mFrmSK5017.txt品番From.Text, String).ToString.Trim
+            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.Trim
             .gstrHINBANTo = .gstrHINBANFrom
         End With
 
@@ -450,13 +450,13 @@ Public Class Frm店別SKU別売上在庫数
                 mdtbTTL.Columns.Add("売上数", System.Type.GetType("System.Decimal"))
                 mdtbTTL.Columns.Add("在庫数", System.Type.GetType("System.Decimal"))
             End If
-            strKey(0) = mdtbTTL.Columns("店舗")
-            strKey(1) = mdtbTTL.Columns("カラー")
-            strKey(2) = mdtbTTL.Columns("サイズ")
-            mdtbTTL.PrimaryKey = strKey
+            dtcPrim(0) = mdtbTTL.Columns("店舗")
+            dtcPrim(1) = mdtbTTL.Columns("カラー")
+            dtcPrim(2) = mdtbTTL.Columns("サイズ")
+            mdtbTTL.PrimaryKey = dtcPrim
 
             ProductObj.mintKaisya = gintIni会社
-            ProductObj.mstrHINBAN = CType(mFrmSK5017.txt品番From.Text, String).ToString.Trim
+            ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.Trim
             ProductObj.Fnc品番在庫一括取得(mdtb商品在庫)
 
             For ii = 0 To mdtb商品在庫.Rows.Count - 1
@@ -488,14 +488,14 @@ Public Class Frm店別SKU別売上在庫数
                 ProductObj.mudtSYOHN(0).mintTENPO = CInt(.gudtOutTable_1.Rows(ii).Item("GTENPO"))
                 ProductObj.mudtSYOHN(0).mlngCD = CLng(.gudtOutTable_1.Rows(ii).Item("GSYOHN"))
                 ' The product lookup runs only when store or product code differs from the
-                ' previous row. Otherwise the previous result in user and the color and size
+                ' previous row. Otherwise the previous result in blnFind and the color and size
                 ' already held in ProductObj are reused. The first row is looked up unless both
                 ' its codes are 0.
                 If lngKeySYOHNBak <> ProductObj.mudtSYOHN(0).mlngCD Or _
                     intKeyTENBak <> ProductObj.mudtSYOHN(0).mintTENPO Then
-                    user = ProductObj.fnc商品_get()
+                    blnFind = ProductObj.fnc商品_get()
                 End If
-                If user Then
+                If blnFind Then
                     objKey(0) = 0
                     objKey(1) = ProductObj.mudtSYOHN(0).mintCOLONO
                     objKey(2) = ProductObj.mudtSYOHN(0).mintSIZENO
@@ -506,8 +506,8 @@ Public Class Frm店別SKU別売上在庫数
                         dr("店舗") = CType(objKey(0), Integer)
                         dr("カラー") = CType(objKey(1), Integer)
                         dr("サイズ") = CType(objKey(2), Integer)
-                        ' Sales dated before the product's mintSSDATE are left out of these pooled
-                        ' figures only; the per-store pass below has no such check.
+                        ' Sales dated before the product's mintSSDATE are not counted (the per-store
+                        ' pass below checks the same).
                         If CInt(.gudtOutTable_1.Rows(ii).Item("GDATE")) >= ProductObj.mudtSYOHN(0).mintSSDATE Then
                             dr("売上数") = CType(.gudtOutTable_1.Rows(ii).Item("TOT1_KOSU"), Decimal)
                         Else
@@ -544,15 +544,14 @@ Public Class Frm店別SKU別売上在庫数
             ' sit side by side and its header can be merged across them. The sorted view is copied
             ' into a clone because sorting a DataView leaves the table's own row order unchanged.
             Dim sortvw As DataView = mdtbTTL.DefaultView
-            Dim i新トラン As DataTable = mdtbTTL.Clone()
-            Dim s_sort As String = "カラー, サイズ, 店舗"
-            sortvw.Sort = s_sort
+            Dim dtbWork As DataTable = mdtbTTL.Clone()
+            sortvw.Sort = "カラー, サイズ, 店舗"
             For Each drv As DataRowView In sortvw
-                i新トラン.ImportRow(drv.Row)
+                dtbWork.ImportRow(drv.Row)
             Next
 
             mdtbTTL.Clear()
-            mdtbTTL = i新トラン
+            mdtbTTL = dtbWork
 
 
             intCnt = CInt((mdtbTTL.Rows.Count + 1) / 2)
@@ -613,9 +612,9 @@ Public Class Frm店別SKU別売上在庫数
                 ProductObj.mudtSYOHN(0).mlngCD = CLng(.gudtOutTable_1.Rows(ii).Item("GSYOHN"))
                 If lngKeySYOHNBak <> ProductObj.mudtSYOHN(0).mlngCD Or _
                     intKeyTENBak <> ProductObj.mudtSYOHN(0).mintTENPO Then
-                    user = ProductObj.fnc商品_get()
+                    blnFind = ProductObj.fnc商品_get()
                 End If
-                If user Then
+                If blnFind Then
 
                     'カラー、サイズカラム追加
                     If intColor <> ProductObj.mudtSYOHN(0).mintCOLONO Or _
@@ -626,8 +625,8 @@ Public Class Frm店別SKU別売上在庫数
                     End If
 
                     'データset
-                    i店舗 = CInt(.gudtOutTable_1.Rows(ii).Item("GTENPO"))
-                    objKey(0) = i店舗
+                    int店舗 = CInt(.gudtOutTable_1.Rows(ii).Item("GTENPO"))
+                    objKey(0) = int店舗
                     dr = mdtb明細.Rows.Find(objKey)
                     ' Sales dated before the product's mintSSDATE are not counted, as in TTL.
                     If dr IsNot Nothing AndAlso CInt(.gudtOutTable_1.Rows(ii).Item("GDATE")) >= ProductObj.mudtSYOHN(0).mintSSDATE Then
@@ -644,7 +643,7 @@ Public Class Frm店別SKU別売上在庫数
             ProductObj.mudtSYOHN = New ProductService.Data(-1) {}
 
 
-            strKey(0) = mdtb明細.Columns("店舗")
+            dtcPrim(0) = mdtb明細.Columns("店舗")
             For ii = 0 To mdtb商品在庫.Rows.Count - 1
                 objKey(0) = CInt(mdtb商品在庫.Rows(ii).Item("TENPO"))
                 dr = mdtb明細.Rows.Find(objKey)
@@ -687,7 +686,7 @@ Public Class Frm店別SKU別売上在庫数
     Private Sub subAddColumns(ByVal inColor As Integer, ByVal inSize As Integer, ByRef ColName As String)
         Dim ii As Integer
         Dim dr As DataRow
-        Dim strKey(0) As DataColumn
+        Dim dtcPrim(0) As DataColumn
         Dim ObjKey(0) As Object
         Dim strColname As String
 
@@ -718,7 +717,7 @@ Public Class Frm店別SKU別売上在庫数
             End If
         End If
 
-        mobjTemplate = CType(mrs表7明細.Template, Template)
+        mobjTemplate = mrs表7明細.Template
         With mobjTemplate
             '   ２Low毎のＣｏｌｕｍｎの追加
             ii = .ColumnHeaders.MaxColumns
@@ -738,8 +737,8 @@ Public Class Frm店別SKU別売上在庫数
             '   ２Low head 'color'
             .ColumnHeaders.Merge(New TRange(mintCol, 0, ii + 1, 0))
             ' The key is set on each call so Find can look up the color master by CD.
-            strKey(0) = gdtbカラー.Columns("CD")
-            gdtbカラー.PrimaryKey = strKey
+            dtcPrim(0) = gdtbカラー.Columns("CD")
+            gdtbカラー.PrimaryKey = dtcPrim
             ObjKey(0) = inColor
             dr = gdtbカラー.Rows.Find(ObjKey)
             If dr Is Nothing Then
@@ -750,8 +749,8 @@ Public Class Frm店別SKU別売上在庫数
             End If
             '   ２Low head 'size'
             .ColumnHeaders.Merge(New TRange(ii, 1, ii + 1, 1))
-            strKey(0) = gdtbサイズ.Columns("CD")
-            gdtbサイズ.PrimaryKey = strKey
+            dtcPrim(0) = gdtbサイズ.Columns("CD")
+            gdtbサイズ.PrimaryKey = dtcPrim
             ObjKey(0) = inSize
             dr = gdtbサイズ.Rows.Find(ObjKey)
             If dr Is Nothing Then
@@ -760,12 +759,12 @@ Public Class Frm店別SKU別売上在庫数
                 .ColumnHeaders(ii, 1).Caption = dr("NM").ToString.Trim
             End If
             '   ２Low head '売'
-            .ColumnHeaders(ii, 2).Caption = gudt項目Data(22).mstrName.Trim
+            .ColumnHeaders(ii, 2).Caption = gudt項目Data(C_表7売上).mstrName.Trim
             '   ２Low head '在'
-            .ColumnHeaders(ii + 1, 2).Caption = gudt項目Data(23).mstrName.Trim
+            .ColumnHeaders(ii + 1, 2).Caption = gudt項目Data(C_表7在庫).mstrName.Trim
 
-            .ColumnHeaders.SetColumnWidth(ii, gudt項目Data(22).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(23).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii, gudt項目Data(C_表7売上).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(C_表7在庫).mintPosX)
 
             '   ２Low cell  set
             .Cells(ii, 0).DataField = "売" & ColName
@@ -782,7 +781,7 @@ Public Class Frm店別SKU別売上在庫数
             .Cells(ii, 0).DisabledForeColor = Color.Blue
 
             '**********************************************************
-            .Cells(ii, 0, ii + 1, 0).SetBorder(New BorderLine(SystemColors.ControlText, CType(7, BorderLineStyle)), CType(63, Borders))
+            .Cells(ii, 0, ii + 1, 0).SetBorder(New BorderLine(SystemColors.ControlText, BorderLineStyle.Dotted), Borders.All)
         End With
         '*** 変更 *************************************************
         mrs表7明細.Template = mobjTemplate
@@ -799,8 +798,8 @@ Public Class Frm店別SKU別売上在庫数
         Next
 
         ' Rows.Find on the store code in fnc明細集計 relies on this key.
-        strKey(0) = mdtb明細.Columns("店舗CD")
-        mdtb明細.PrimaryKey = strKey
+        dtcPrim(0) = mdtb明細.Columns("店舗CD")
+        mdtb明細.PrimaryKey = dtcPrim
 
         ' Columns added to a table that has rows start as DBNull. Setting the TTL row and every
         ' store row to 0 keeps the Decimal conversions in the sums from failing.

@@ -52,7 +52,7 @@ Public Class Frm店別色別売上在庫数
 
     Private Sub Frm店別色別売上在庫数_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim strKEY(0) As MKeyAction
+        Dim objKeyAction(0) As MKeyAction
 
         Cursor.Current = Cursors.WaitCursor
 
@@ -61,10 +61,10 @@ Public Class Frm店別色別売上在庫数
         mrs表3明細.Visible = False
 
         '帳票出力１
-        If gudt項目Data(8).mintFlag <> 0 Then
+        If gudt項目Data(C_表3明細).mintFlag <> 0 Then
             mrs表3明細.Visible = True
-            mrs表3明細.Top = gudt項目Data(8).mintPosY
-            mrs表3明細.Left = gudt項目Data(8).mintPosX
+            mrs表3明細.Top = gudt項目Data(C_表3明細).mintPosY
+            mrs表3明細.Left = gudt項目Data(C_表3明細).mintPosX
         End If
 
 
@@ -109,7 +109,7 @@ Public Class Frm店別色別売上在庫数
         ' With store 99999 and item flag 10 or 11, the groups come from the store-selection form.
         ' Otherwise only the group of the store in txt店舗From is used, and CInt throws if that text
         ' is not numeric.
-        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+        If gintIni処理店舗 = C_AllTenpo And (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
             For ii As Integer = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
                 If gFrm店舗選択.mudtGROUP_SET(ii).blnGSEL = True Then
                     If mintGroup Is Nothing Then
@@ -176,14 +176,14 @@ next_step:
             End If
         Next ii
 
-        strKEY(0) = MKeyAction.EditStart
-        mrs表3明細.Shortcuts.Add(Keys.Enter, strKEY)
+        objKeyAction(0) = MKeyAction.EditStart
+        mrs表3明細.Shortcuts.Add(Keys.Enter, objKeyAction)
 
     End Sub
 
     Private Sub Frm店別色別売上在庫数_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         '見出し、キー項目の表示
-        gHeaderTitle = gudt項目Data(8).mstrMemo1.TrimEnd()
+        gHeaderTitle = gudt項目Data(C_表3明細).mstrMemo1.TrimEnd()
 
         CntHP.mcntHP_Init()
 
@@ -205,35 +205,35 @@ next_step:
 
         'Fキーの設定
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F" & 1
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = System.Drawing.Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = System.Drawing.Color.Black
 
-        CntFP.mcntFPintF_FUNC(3) = False
-        CntFP.mcntFPstrL_NAME(3) = "F" & 3
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-        CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+        CntFP.mcntFPintF_FUNC(F中止) = False
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = System.Drawing.Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = System.Drawing.Color.Red
 
-        CntFP.mcntFPintF_FUNC(10) = True
-        CntFP.mcntFPstrL_NAME(10) = "F" & 10
-        CntFP.mcntFPstrB_NAME(10) = "フォロー"
-        CntFP.mcntFPcolBColor(10) = ColorBStockFollow
-        CntFP.mcntFPcolFColor(10) = ColorFStockFollow
+        CntFP.mcntFPintF_FUNC(FuncStockFollow) = True
+        CntFP.mcntFPstrL_NAME(FuncStockFollow) = "F" & FuncStockFollow
+        CntFP.mcntFPstrB_NAME(FuncStockFollow) = "フォロー"
+        CntFP.mcntFPcolBColor(FuncStockFollow) = ColorBStockFollow
+        CntFP.mcntFPcolFColor(FuncStockFollow) = ColorFStockFollow
 
-        CntFP.mcntFPintF_FUNC(11) = True
-        CntFP.mcntFPstrL_NAME(11) = "F" & 11
-        CntFP.mcntFPstrB_NAME(11) = "店間移動"
-        CntFP.mcntFPcolBColor(11) = gcolB店間移動
-        CntFP.mcntFPcolFColor(11) = gcolF店間移動
+        CntFP.mcntFPintF_FUNC(F店間移動) = True
+        CntFP.mcntFPstrL_NAME(F店間移動) = "F" & F店間移動
+        CntFP.mcntFPstrB_NAME(F店間移動) = "店間移動"
+        CntFP.mcntFPcolBColor(F店間移動) = gcolB店間移動
+        CntFP.mcntFPcolFColor(F店間移動) = gcolF店間移動
 
-        CntFP.mcntFPintF_FUNC(12) = False
-        CntFP.mcntFPstrL_NAME(12) = "F" & 12
-        CntFP.mcntFPstrB_NAME(12) = "表示"
-        CntFP.mcntFPcolBColor(12) = gcolB表示
-        CntFP.mcntFPcolFColor(12) = gcolF表示
+        CntFP.mcntFPintF_FUNC(F表示) = False
+        CntFP.mcntFPstrL_NAME(F表示) = "F" & F表示
+        CntFP.mcntFPstrB_NAME(F表示) = "表示"
+        CntFP.mcntFPcolBColor(F表示) = gcolB表示
+        CntFP.mcntFPcolFColor(F表示) = gcolF表示
 
         Call CntFP.cntsubFP_Disp(1)
 
@@ -261,10 +261,10 @@ next_step:
         Cursor.Current = Cursors.WaitCursor
 
         Select Case e
-            Case 1
+            Case F終了
                 '終了
                 Me.Close()
-            Case 3
+            Case F中止
                 '中止
                 mrs表3明細.Redraw = False
                 mrs表3明細.DataSource = Nothing
@@ -296,7 +296,7 @@ next_step:
             Case 6
             Case 7
             Case 8
-            Case 10
+            Case FuncStockFollow
                 With gobjCommDB
                     If .FncGET_MSG(37, 37) = True Then
                         CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -319,7 +319,7 @@ next_step:
                 CntFP.mcntFPstrMsg = ""
 
                 Call CntFP.cntsubFP_Disp(5)
-            Case 11
+            Case F店間移動
                 With gobjCommDB
                     If .FncGET_MSG(37, 37) = True Then
                         CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -339,7 +339,7 @@ next_step:
                 CntFP.mcntFPstrMsg = ""
 
                 Call CntFP.cntsubFP_Disp(5)
-            Case 12
+            Case F表示
                 mrs表3明細.Redraw = False
                 mrs表3明細.DataSource = Nothing
                 For ii = 0 To mdtb明細.Rows.Count - 1
@@ -374,12 +374,12 @@ next_step:
         ' Each call creates a new aggregation form; the field of the same name is not used here.
         Dim mFrm集計明細 As New Frm集計明細.mFrm集計明細
         Dim drwNew As DataRow
-        Dim intMAX As Integer, intI As Integer
+        Dim intMAX As Integer, intColor As Integer
         Dim intFromDate As Integer, intTodate As Integer
         Dim intRowTenpo As Integer
         Dim ii As Integer
 
-        Dim drwKEY(2) As DataColumn
+        Dim dtcKEY(2) As DataColumn
         Dim objKEY(2) As Object
 
         Dim lngSYOHN As Long
@@ -455,7 +455,7 @@ next_step:
             .gPara基本(6).lngTo = .gPara基本(6).lngFrom
 
             .gPara基本(26).blnWhereFlag = True
-            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.ToString.Trim
+            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.Trim
             .gstrHINBANTo = .gstrHINBANFrom
 
             '集計期間のセット
@@ -513,15 +513,15 @@ next_step:
         End If
 
         '主キーの設定
-        drwKEY(0) = mdtbTTL.Columns("店舗")
-        drwKEY(1) = mdtbTTL.Columns("カラー")
-        drwKEY(2) = mdtbTTL.Columns("サイズ")
-        mdtbTTL.PrimaryKey = drwKEY
+        dtcKEY(0) = mdtbTTL.Columns("店舗")
+        dtcKEY(1) = mdtbTTL.Columns("カラー")
+        dtcKEY(2) = mdtbTTL.Columns("サイズ")
+        mdtbTTL.PrimaryKey = dtcKEY
 
         '店舗コード
 
         ProductObj.mintKaisya = gintIni会社
-        ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.ToString.Trim
+        ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.Trim
         ProductObj.Fnc品番在庫一括取得(mdtb商品在庫)
 
         '商品店別在庫データのTTLライン作成
@@ -598,7 +598,7 @@ next_step:
         CntFP.mcntFPintPbar(1) += (intMAX \ 2)
         Call CntFP.cntsubFP_Disp(6)
 
-        ' The table is empty only when there is no stock and no sales on or after the start date;
+        ' The table is empty only when there is no stock and no sale of a product in the master;
         ' the function then returns False.
         If mdtbTTL.Rows.Count = 0 Then
             gobjCommDB.FncGET_MSG(15, 0)
@@ -612,8 +612,7 @@ next_step:
         ' into a clone that keeps the schema and key.
         Dim dtvWork As DataView = mdtbTTL.DefaultView
         Dim dtbWork As DataTable = mdtbTTL.Clone
-        Dim strSORT As String = "カラー, サイズ, 店舗"
-        dtvWork.Sort = strSORT
+        dtvWork.Sort = "カラー, サイズ, 店舗"
         For Each drwVIEW As DataRowView In dtvWork
             dtbWork.ImportRow(drwVIEW.Row)
         Next
@@ -630,7 +629,7 @@ next_step:
         strCOLOR_SET = Nothing
 
         'TTLコントロール行
-        intI = -1
+        intColor = -1
         intCOUNT = 0
         ' Rows are sorted by color, so columns are created in ascending color order. intCOUNT
         ' stays 0, and the sums written to the TTL row here are replaced by the column totals
@@ -639,11 +638,11 @@ next_step:
             CntFP.mcntFPintPbar(1) += 1
             CntFP.cntsubFP_Disp(6)
 
-            If intI <> CInt(mdtbTTL.Rows(ii).Item("カラー")) Then
-                intI = CInt(mdtbTTL.Rows(ii).Item("カラー"))
+            If intColor <> CInt(mdtbTTL.Rows(ii).Item("カラー")) Then
+                intColor = CInt(mdtbTTL.Rows(ii).Item("カラー"))
 
                 'カラー項目設定
-                Call subAddColumns(intI, strCOLOR_SET)
+                Call subAddColumns(intColor, strCOLOR_SET)
 
             End If
 
@@ -659,10 +658,10 @@ next_step:
 
         ' Keyed by store code so result rows can find their store row. Stores outside the selected
         ' groups find no row and are skipped.
-        ReDim drwKEY(0)
+        ReDim dtcKEY(0)
         ReDim objKEY(0)
-        drwKEY(0) = mdtb明細.Columns("店舗CD")
-        mdtb明細.PrimaryKey = drwKEY
+        dtcKEY(0) = mdtb明細.Columns("店舗CD")
+        mdtb明細.PrimaryKey = dtcKEY
 
         ' フォロー  リードタイム項目設定１====================================================
 
@@ -673,7 +672,7 @@ next_step:
 
         'データの設定
         strCOLOR_SET = Nothing
-        intI = -1
+        intColor = -1
 
         '売上の対象店行検索
         ReDim ProductObj.mudtSYOHN(0)
@@ -704,12 +703,12 @@ next_step:
             If blnGetFLAG = False Then Continue For
             ' Sales dated before the product's mintSSDATE are not counted, as in TTL.
             If CInt(mFrm集計明細.gudtOutTable_1.Rows(ii).Item("GDATE")) < ProductObj.mudtSYOHN(0).mintSSDATE Then Continue For
-            If intI <> ProductObj.mudtSYOHN(0).mintCOLONO Then
+            If intColor <> ProductObj.mudtSYOHN(0).mintCOLONO Then
                 '次色の場合
-                intI = ProductObj.mudtSYOHN(0).mintCOLONO
+                intColor = ProductObj.mudtSYOHN(0).mintCOLONO
                 '挿入列名
                 'カラー項目設定
-                Call subAddColumns(intI, strCOLOR_SET)
+                Call subAddColumns(intColor, strCOLOR_SET)
 
             End If
             decVALUE = CDec(mFrm集計明細.gudtOutTable_1.Rows(ii).Item("TOT1_KOSU"))
@@ -721,9 +720,9 @@ next_step:
 
         CntFP.mcntFPintPbar(1) += (intMAX \ 2)
 
-        ReDim drwKEY(0)
+        ReDim dtcKEY(0)
         ReDim objKEY(0)
-        drwKEY(0) = mdtb明細.Columns("店舗")
+        dtcKEY(0) = mdtb明細.Columns("店舗")
         ''在庫数の集計
         For ii = 0 To mdtb商品在庫.Rows.Count - 1
             objKEY(0) = CInt(mdtb商品在庫.Rows(ii).Item("TENPO"))
@@ -770,10 +769,10 @@ next_step:
     Private Sub sub店舗_範囲_To_集計()
 
         Dim ii As Integer, jj As Integer
-        Dim lngCOUNT As Integer
+        Dim intCOUNT As Integer
         Dim mFrm集計明細 As Frm集計明細.mFrm集計明細
 
-        lngCOUNT = PrintRangeFormObj.gFrm店舗選択.mintTenpo_Max
+        intCOUNT = PrintRangeFormObj.gFrm店舗選択.mintTenpo_Max
 
         '集計モジュールの設定
         mFrm集計明細 = gFrm集計明細
@@ -791,7 +790,7 @@ next_step:
 
             ' Copies the selected store codes, in list order, into the shared aggregation form.
             ' mintTENPO_Free_MAX ends equal to the array length, or 0 when nothing is selected.
-            For ii = 0 To lngCOUNT - 1
+            For ii = 0 To intCOUNT - 1
                 '対象条件
                 If PrintRangeFormObj.gFrm店舗選択.mudtTENPO_SET(ii).blnTSEL = True Then
                     jj = jj + 1
@@ -807,11 +806,11 @@ next_step:
     Private Sub subｱｲﾃﾑ_範囲_To_集計()
 
         Dim ii As Integer, jj As Integer
-        Dim lngCOUNT As Integer
+        Dim intCOUNT As Integer
 
         Dim mFrm集計明細 As Frm集計明細.mFrm集計明細
 
-        lngCOUNT = PrintRangeFormObj.gFrm部門選択.mintBumon_Max
+        intCOUNT = PrintRangeFormObj.gFrm部門選択.mintBumon_Max
 
         '集計モジュールの設定
         mFrm集計明細 = gFrm集計明細
@@ -829,7 +828,7 @@ next_step:
 
             ' Copies the selected department codes the same way; mintBUMON_Free_MAX ends equal to
             ' the array length.
-            For ii = 0 To lngCOUNT - 1
+            For ii = 0 To intCOUNT - 1
                 '対象条件
                 If PrintRangeFormObj.gFrm部門選択.mudtBUMON_SET(ii).blnBSEL = True Then
                     jj = jj + 1
@@ -850,7 +849,7 @@ next_step:
 
         Dim ForCnt As Integer
         Dim drwTarget As DataRow
-        Dim drwKEY(0) As DataColumn
+        Dim dtcKEY(0) As DataColumn
         Dim objKEY(0) As Object
         Dim strColumnName As String
 
@@ -886,8 +885,8 @@ next_step:
             .ColumnHeaders.Merge(New GrapeCity.Win.ElTabelle.TRange(ForCnt, 0, ForCnt + 1, 0))
 
             ' Sets the primary key of the shared color table on every call.
-            drwKEY(0) = gdtbカラー.Columns("CD")
-            gdtbカラー.PrimaryKey = drwKEY
+            dtcKEY(0) = gdtbカラー.Columns("CD")
+            gdtbカラー.PrimaryKey = dtcKEY
             objKEY(0) = inColor
             drwTarget = gdtbカラー.Rows.Find(objKEY)
             If IsNothing(drwTarget) = True Then
@@ -898,12 +897,12 @@ next_step:
                 .ColumnHeaders(ForCnt, 0).Caption = drwTarget.Item("NM").ToString.Trim
             End If
 
-            .ColumnHeaders(ForCnt, 0 + 1).Caption = gudt項目Data(9).mstrName.Trim        '売上数量
-            .ColumnHeaders(ForCnt + 1, 0 + 1).Caption = gudt項目Data(10).mstrName.Trim       '在庫数量
+            .ColumnHeaders(ForCnt, 0 + 1).Caption = gudt項目Data(C_表3売上).mstrName.Trim        '売上数量
+            .ColumnHeaders(ForCnt + 1, 0 + 1).Caption = gudt項目Data(C_表3在庫).mstrName.Trim       '在庫数量
 
             '列幅の設定
-            .ColumnHeaders.SetColumnWidth(ForCnt, gudt項目Data(9).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ForCnt + 1, gudt項目Data(10).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ForCnt, gudt項目Data(C_表3売上).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ForCnt + 1, gudt項目Data(C_表3在庫).mintPosX)
 
             .Cells(ForCnt, 0).DataField = "売" & ColName
             .Cells(ForCnt + 1, 0).DataField = "在" & ColName
@@ -932,8 +931,8 @@ next_step:
 
         ' Setting the key throws if two store rows share a code, or if a store uses code 0, which
         ' the TTL row holds.
-        drwKEY(0) = mdtb明細.Columns("店舗CD")
-        mdtb明細.PrimaryKey = drwKEY
+        dtcKEY(0) = mdtb明細.Columns("店舗CD")
+        mdtb明細.PrimaryKey = dtcKEY
 
         'ＴＴＬ行
         mdtb明細.Rows(0).Item("売" & ColName) = 0

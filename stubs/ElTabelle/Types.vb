@@ -61,12 +61,11 @@ Namespace GrapeCity.Win.ElTabelle
         Enter = 3
         ''' <summary>Starts editing the current cell, or ends editing when it is under way.</summary>
         EnterCell = 4
-        ''' <summary>Starts editing the current cell, or ends editing when it is under way. The per-SKU
-        ''' screen passes the number 15 where its sibling screen passes EditStart.</summary>
+        ''' <summary>Starts editing the current cell, or ends editing when it is under way.</summary>
         EditStart = 15
     End Enum
 
-    ''' <summary>Line styles of SetBorder. The per-SKU screen passes 7 where its sibling screen passes Dotted.</summary>
+    ''' <summary>Line styles of SetBorder.</summary>
     Public Enum BorderLineStyle
         Thin = 1
         Solid = 2
@@ -74,7 +73,7 @@ Namespace GrapeCity.Win.ElTabelle
         Dotted = 7
     End Enum
 
-    ''' <summary>Which sides SetBorder draws; every screen passes all of them (63).</summary>
+    ''' <summary>Which sides SetBorder draws; every screen passes all of them.</summary>
     <Flags()> Public Enum Borders
         All = 63
         AllBorders = 63
