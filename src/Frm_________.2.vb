@@ -30,7 +30,7 @@ Public Class Frm本部在庫ﾌｫﾛｰ表
         End Set
     End Property
 
-    Private Sub Frm本部色別在庫ﾌｫﾛｰ表_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frm本部在庫ﾌｫﾛｰ表_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         '--------------------------------------------------------------
         '機能:キーイベント
         '引数:sender, e
@@ -48,7 +48,7 @@ Public Class Frm本部在庫ﾌｫﾛｰ表
         End If
     End Sub
 
-    Private Sub Frm本部色別在庫ﾌｫﾛｰ表_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub Frm本部在庫ﾌｫﾛｰ表_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         '--------------------------------------------------------------
         '機能:キーイベント
         '引数:sender, e
@@ -62,17 +62,17 @@ Public Class Frm本部在庫ﾌｫﾛｰ表
 
     End Sub
 
-    Private Sub Frm本部色別在庫ﾌｫﾛｰ表_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm本部在庫ﾌｫﾛｰ表_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sysActions(0) As MKeyAction
         Dim k(0) As DataColumn
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor          'カーソルをビジー状態にする
         mrs表4明細.Redraw = False
         mrs表4明細.Visible = False
-        If gudt項目Data(11).mintFlag <> 0 Then
+        If gudt項目Data(C_表4明細).mintFlag <> 0 Then
             mrs表4明細.Visible = True
-            mrs表4明細.Top = gudt項目Data(11).mintPosY
-            mrs表4明細.Left = gudt項目Data(11).mintPosX
+            mrs表4明細.Top = gudt項目Data(C_表4明細).mintPosY
+            mrs表4明細.Left = gudt項目Data(C_表4明細).mintPosX
         End If
 
         mrs表4明細.CornerHeaders.SetColumnWidth(0, 100)
@@ -119,7 +119,7 @@ Public Class Frm本部在庫ﾌｫﾛｰ表
         ' With the all-store setting 99999 and item flag 10 or 11, the groups ticked in the store
         ' selection form are used; otherwise the group of the single store in txt店舗From. If no
         ' group results, no store rows are added.
-        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+        If gintIni処理店舗 = C_AllTenpo And (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
             For ii = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
                 If gFrm店舗選択.mudtGROUP_SET(ii).blnGSEL Then
                     If mintGroup Is Nothing Then
@@ -138,9 +138,9 @@ Public Class Frm本部在庫ﾌｫﾛｰ表
                 mintGroup(0) = gobjTenpo.mudtTENPO(0).mintGRUP
             End If
         End If
-        For ii2 As Integer = 0 To gdtbTenpo.Rows.Count - 1
+        For ii As Integer = 0 To gdtbTenpo.Rows.Count - 1
             gobjTenpo.mudtTENPO(0).mintKAISYA = gintIni会社
-            gobjTenpo.mudtTENPO(0).mintCD = CInt(gdtbTenpo.Rows(ii2)("CD"))
+            gobjTenpo.mudtTENPO(0).mintCD = CInt(gdtbTenpo.Rows(ii)("CD"))
             If gobjTenpo.fnc店舗_get() Then
                 If mintGroup Is Nothing Then
                     Exit For
@@ -197,7 +197,7 @@ NEXT_TENPO:
 
     Private Sub Frm本部在庫ﾌｫﾛｰ表_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim ii As Integer
-        gHeaderTitle = gudt項目Data(11).mstrMemo1.TrimEnd
+        gHeaderTitle = gudt項目Data(C_表4明細).mstrMemo1.TrimEnd
         CntHP.mcntHP_Init()
         CntHP.mcntHP_NAME(0) = gHeaderTitle
         For ii = 1 To 9
@@ -211,30 +211,30 @@ NEXT_TENPO:
         'ファンクション
         CntFP.mcntFP_Init()
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F" & 1
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = Color.Black
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = Color.Black
 
-        CntFP.mcntFPintF_FUNC(3) = True
-        CntFP.mcntFPstrL_NAME(3) = "F" & 3
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = Color.LightPink
-        CntFP.mcntFPcolFColor(3) = Color.Red
+        CntFP.mcntFPintF_FUNC(F中止) = True
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = Color.Red
 
-        CntFP.mcntFPintF_FUNC(11) = True                  'Ｆ11
-        CntFP.mcntFPstrL_NAME(11) = "F" & 11
-        CntFP.mcntFPstrB_NAME(11) = "配分印字"
-        CntFP.mcntFPcolBColor(11) = gcolB配分印字
-        CntFP.mcntFPcolFColor(11) = gcolF配分印字
+        CntFP.mcntFPintF_FUNC(F配分印字) = True                  'Ｆ11
+        CntFP.mcntFPstrL_NAME(F配分印字) = "F" & F配分印字
+        CntFP.mcntFPstrB_NAME(F配分印字) = "配分印字"
+        CntFP.mcntFPcolBColor(F配分印字) = gcolB配分印字
+        CntFP.mcntFPcolFColor(F配分印字) = gcolF配分印字
 
 
-        CntFP.mcntFPintF_FUNC(12) = True
-        CntFP.mcntFPstrL_NAME(12) = "F" & 12
-        CntFP.mcntFPstrB_NAME(12) = "実行"
-        CntFP.mcntFPcolBColor(12) = gcolB実行
-        CntFP.mcntFPcolFColor(12) = gcolF実行
+        CntFP.mcntFPintF_FUNC(F実行) = True
+        CntFP.mcntFPstrL_NAME(F実行) = "F" & F実行
+        CntFP.mcntFPstrB_NAME(F実行) = "実行"
+        CntFP.mcntFPcolBColor(F実行) = gcolB実行
+        CntFP.mcntFPcolFColor(F実行) = gcolF実行
 
         CntFP.cntsubFP_Disp(1)              'ファンクション画面表示
 
@@ -268,19 +268,19 @@ NEXT_TENPO:
         Dim mintSuu As Integer
         Dim mrow As DataRow
         Dim mrow移動DENP As DataRow
-        Dim kkk As Integer
+        Dim intCnt As Integer
         Dim mblnNEW配分取得 As Boolean
         Dim mblnRESULT As Boolean
-        Dim mintKeyValue(2) As Object
+        Dim mobjKeyValue(2) As Object
         Dim mppKeys(2) As DataColumn
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor          'カーソルをビジー状態にする
 
         'ファンクションキー制御
         Select Case e
-            Case 1              '   終了(F1)
+            Case F終了              '   終了(F1)
                 Me.Close()
-            Case 3
+            Case F中止
                 ' Clears the quantity cells (table columns 4, 7, 10 …) of every row except TTL,
                 ' head-office rows included.
                 mrs表4明細.Redraw = False
@@ -313,7 +313,7 @@ NEXT_TENPO:
             ' Writes one distribution record per ordinary store and colour with a nonzero
             ' quantity, updates a record that already exists, and deletes an existing record whose
             ' quantity is now zero. Size is always 0.
-            Case 12
+            Case F実行
                 gobjCommDB.FncGET_MSG(157, 14)
 
                 If MsgBox(gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2, MsgBoxStyle.YesNo, "確認") = MsgBoxResult.Yes Then
@@ -323,7 +323,7 @@ NEXT_TENPO:
                     mobjBunpai.mobjcommDB = gobjCommDB
                     mobjBunpai.mintTNMTNO = gintIni端末
                     mobjBunpai.mstrPGMID = gstrPGMID
-                    kkk = 0
+                    intCnt = 0
                     ' jj walks the sales columns (2, 5, 8 …); jj+2 is the same colour's quantity
                     ' column.
                     For jj = 2 To mdtb明細.Columns.Count - 1 Step 3
@@ -356,21 +356,21 @@ NEXT_TENPO:
 
                                 mobjBunpai.mintDENP = 0
 
-                                mintKeyValue(0) = CInt(mdtb明細.Rows(ii).Item(0))
+                                mobjKeyValue(0) = CInt(mdtb明細.Rows(ii).Item(0))
                                 ' The colour comes from the column name: "売0012" gives 12.
-                                mintKeyValue(1) = CInt(Mid(mdtb明細.Columns(jj).ColumnName, 2, 4))
-                                mintKeyValue(2) = 0
+                                mobjKeyValue(1) = CInt(Mid(mdtb明細.Columns(jj).ColumnName, 2, 4))
+                                mobjKeyValue(2) = 0
 
-                                mrow移動DENP = mdtbDENP.Rows.Find(mintKeyValue)
+                                mrow移動DENP = mdtbDENP.Rows.Find(mobjKeyValue)
                                 ' A slip row is made only for a nonzero quantity; a zero quantity
                                 ' with no cached slip goes on with slip 0.
                                 If mrow移動DENP Is Nothing Then
                                     If mintSuu <> 0 Then
                                         mrow移動DENP = mdtbDENP.NewRow()
 
-                                        mrow移動DENP(0) = mintKeyValue(0)
-                                        mrow移動DENP(1) = mintKeyValue(1)
-                                        mrow移動DENP(2) = mintKeyValue(2)
+                                        mrow移動DENP(0) = mobjKeyValue(0)
+                                        mrow移動DENP(1) = mobjKeyValue(1)
+                                        mrow移動DENP(2) = mobjKeyValue(2)
                                         mrow移動DENP(3) = 0
 
                                         mdtbDENP.Rows.Add(mrow移動DENP)
@@ -405,14 +405,14 @@ NEXT_TENPO:
                                         .mudtBUNPAI(0).mintMGYO = 0                   '連番
                                         .mudtBUNPAI(0).mintGYO = 1
                                         .mudtBUNPAI(0).mstrHINBAN = mFrmSK5017.txt品番From.Text.TrimEnd
-                                        .mudtBUNPAI(0).mintCOLONO = mintKeyValue(1)
-                                        .mudtBUNPAI(0).mintSIZENO = mintKeyValue(2)
+                                        .mudtBUNPAI(0).mintCOLONO = mobjKeyValue(1)
+                                        .mudtBUNPAI(0).mintSIZENO = mobjKeyValue(2)
                                         ' The store key is replaced by the head-office code, so
                                         ' the JAN is looked up for head office, this colour and
                                         ' size 0; the slip lookup for this row is already done. A
                                         ' missing JAN gives 0.
-                                        mintKeyValue(0) = CInt(mdtb明細.Rows(mintJLine(0)).Item(0))
-                                        mrow = mdtbJAN.Rows.Find(mintKeyValue)
+                                        mobjKeyValue(0) = CInt(mdtb明細.Rows(mintJLine(0)).Item(0))
+                                        mrow = mdtbJAN.Rows.Find(mobjKeyValue)
                                         If mrow Is Nothing Then
                                             .mudtBUNPAI(0).mlngJAN = 0
                                         Else
@@ -425,12 +425,12 @@ NEXT_TENPO:
                                         .mintBUNPAI_Max = .mudtBUNPAI.Length
                                         If mblnNEW配分取得 Then
                                             mblnRESULT = .fnc分配_変更()
-                                            ' kkk counts inserts and updates, not deletions, and
+                                            ' intCnt counts inserts and updates, not deletions, and
                                             ' is shown in the completion message.
-                                            kkk = kkk + 1
+                                            intCnt = intCnt + 1
                                         Else
                                             mblnRESULT = .fnc分配_新規()
-                                            kkk = kkk + 1
+                                            intCnt = intCnt + 1
                                         End If
 
                                     End With
@@ -454,13 +454,13 @@ END_WRITE:
                     If mblnRESULT Then
                         gobjCommDB.FncGET_MSG(157, 84)
 
-                        CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & Format(kkk, "#0") & gobjCommDB.mstrMsg_2
+                        CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & Format(intCnt, "#0") & gobjCommDB.mstrMsg_2
 
                         CntFP.cntsubFP_Disp(5)              'メッセージ画面表示
                     End If
                     mobjBunpai.mudtBUNPAI = New clsBUNPAI.mclsBUNPAI.Data(-1) {}
                 End If
-            Case 11
+            Case F配分印字
                 ' With the wait argument True, this form blocks until SK5009.exe, from the
                 ' program's own folder, exits.
                 Shell(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True)
@@ -480,7 +480,7 @@ END_WRITE:
 
         Dim ii As Integer
         Dim ColName As String
-        Dim mlngKOSU, GKOSU As Decimal
+        Dim mdecKOSU, GKOSU As Decimal
         Dim mrow明細 As DataRow
         Dim jj As Integer
         Dim setYM, tmpYM As Integer
@@ -490,7 +490,6 @@ END_WRITE:
         Dim LASTTENPO As Integer = 0
         Dim mblnRESULT As Boolean
         Dim ldtbSort As DataTable
-        Dim mstrSearch As String
         Dim Dv As DataView
         Dim Row As DataRowView
 
@@ -542,7 +541,7 @@ END_WRITE:
             .gParaヒント(10).strHinto = " /*+ INDEX(zaitz zaitz_idx_1) */ "
 
             .gPara基本(26).blnWhereFlag = True
-            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.ToString.Trim
+            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.Trim
             .gstrHINBANTo = .gstrHINBANFrom
             gobj日付管理.mintStartDate = gintSTART_Date
             gobj日付管理.mintEndDate = gobj日付管理.mintStartDate
@@ -590,7 +589,7 @@ END_WRITE:
         mdtbTTL.PrimaryKey = mppKeys
 
         ProductObj.mintKaisya = gintIni会社
-        ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.ToString.Trim
+        ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.Trim
         ProductObj.Fnc品番在庫一括取得(mdtb商品在庫)
 
         ' First pass over stock: keeps the first JAN seen per store, colour and size, and adds a
@@ -722,8 +721,7 @@ END_WRITE:
         'ソート文字列の取得
         Dv = mdtbTTL.DefaultView
         ldtbSort = mdtbTTL.Clone
-        mstrSearch = "カラー, サイズ, 店舗"
-        Dv.Sort = mstrSearch
+        Dv.Sort = "カラー, サイズ, 店舗"
 
         'ソート後のテーブル作成
         For Each Row In Dv
@@ -749,9 +747,9 @@ END_WRITE:
 
             jj = mdtbTTL.Rows(ii)("カラー")
             Call subAddColumns(jj, ColName)
-            mlngKOSU = mdtbTTL.Rows(ii)("売上数")
+            mdecKOSU = mdtbTTL.Rows(ii)("売上数")
 
-            GKOSU = CDec(mdtb明細.Rows(0)("売" & ColName)) + mlngKOSU
+            GKOSU = CDec(mdtb明細.Rows(0)("売" & ColName)) + mdecKOSU
             mdtb明細.Rows(0)("売" & ColName) = GKOSU
         Next
         ' mdtb明細 is keyed by 店舗CD alone for the store lookups below.
@@ -792,10 +790,10 @@ END_WRITE:
                         jj = .mudtSYOHN(0).mintCOLONO
 
                         Call subAddColumns(jj, ColName)
-                        mlngKOSU = mFrm集計明細.gudtOutTable_1.Rows(ii).Item("TOT1_KOSU")
+                        mdecKOSU = mFrm集計明細.gudtOutTable_1.Rows(ii).Item("TOT1_KOSU")
 
 
-                        GKOSU = CDec(mrow明細("売" & ColName)) + mlngKOSU
+                        GKOSU = CDec(mrow明細("売" & ColName)) + mdecKOSU
                         mrow明細("売" & ColName) = GKOSU
                         mrow明細("Ｆ" & ColName) = 0
 
@@ -921,14 +919,14 @@ END_WRITE:
 
             .ColumnHeaders.Merge(New TRange(ii, 0, ii + 2, 0))
 
-            .ColumnHeaders(ii, 1).Caption = gudt項目Data(12).mstrName.Trim
-            .ColumnHeaders(ii + 1, 1).Caption = gudt項目Data(13).mstrName.Trim
-            .ColumnHeaders(ii + 2, 1).Caption = gudt項目Data(14).mstrName.Trim
+            .ColumnHeaders(ii, 1).Caption = gudt項目Data(C_表4売上).mstrName.Trim
+            .ColumnHeaders(ii + 1, 1).Caption = gudt項目Data(C_表4在庫).mstrName.Trim
+            .ColumnHeaders(ii + 2, 1).Caption = gudt項目Data(ColTable4Follow).mstrName.Trim
 
             '列幅
-            .ColumnHeaders.SetColumnWidth(ii, gudt項目Data(12).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(13).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 2, gudt項目Data(14).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii, gudt項目Data(C_表4売上).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(C_表4在庫).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 2, gudt項目Data(ColTable4Follow).mintPosX)
 
             'マスタ項目定義
             .Cells(ii, 0).DataField = "売" & ColName

@@ -46,10 +46,10 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
         mintColor = 0
         mintCol = 0
         mrs表8明細.Visible = False
-        If gudt項目Data(24).mintFlag <> 0 Then
+        If gudt項目Data(C_表8明細).mintFlag <> 0 Then
             mrs表8明細.Visible = True
-            mrs表8明細.Top = gudt項目Data(24).mintPosY
-            mrs表8明細.Left = gudt項目Data(24).mintPosX
+            mrs表8明細.Top = gudt項目Data(C_表8明細).mintPosY
+            mrs表8明細.Left = gudt項目Data(C_表8明細).mintPosX
         End If
 
         mrs表8明細.CornerHeaders.SetColumnWidth(0, 100)
@@ -68,8 +68,8 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
         mdtb明細.Clear()
         ' Columns are removed from last to first so that each removal does not shift the indexes
         ' still to be visited.
-        For intRow As Integer = mdtb明細.Columns.Count - 1 To 0 Step -1
-            mdtb明細.Columns.Remove(mdtb明細.Columns(intRow).ColumnName)
+        For intCol As Integer = mdtb明細.Columns.Count - 1 To 0 Step -1
+            mdtb明細.Columns.Remove(mdtb明細.Columns(intCol).ColumnName)
         Next
         mdtb明細.Columns.Add("店舗CD", GetType(Int32))
         mdtb明細.Columns.Add("店舗名", GetType(String))
@@ -101,7 +101,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
         End If
 
         'グループ選択
-        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+        If gintIni処理店舗 = C_AllTenpo And (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
             For i = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
                 If gFrm店舗選択.mudtGROUP_SET(i).blnGSEL = True Then
                     If mintGroup Is Nothing Then
@@ -199,7 +199,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
     Private Sub Frm本部SKU在庫ﾌｫﾛｰ表_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         'ヘッダー制御
-        gHeaderTitle = gudt項目Data(24).mstrMemo1.TrimEnd
+        gHeaderTitle = gudt項目Data(C_表8明細).mstrMemo1.TrimEnd
         CntHP.mcntHP_Init()
         CntHP.mcntHP_NAME(0) = gHeaderTitle
         For intCnt As Integer = 1 To 9
@@ -216,30 +216,30 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
         '-----------------------------------------------------------------------------------------------------------
         CntFP.mcntFPintF_FUNC(0) = True
 
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F" & CStr(1)
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = System.Drawing.Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = System.Drawing.Color.Black
 
-        CntFP.mcntFPintF_FUNC(3) = True
-        CntFP.mcntFPstrL_NAME(3) = "F" & CStr(3)
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-        CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+        CntFP.mcntFPintF_FUNC(F中止) = True
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = System.Drawing.Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = System.Drawing.Color.Red
 
-        CntFP.mcntFPintF_FUNC(11) = True
-        CntFP.mcntFPstrL_NAME(11) = "F" & CStr(11)
-        CntFP.mcntFPstrB_NAME(11) = "配分印字"
-        CntFP.mcntFPcolBColor(11) = gcolB配分印字
-        CntFP.mcntFPcolFColor(11) = gcolF配分印字
+        CntFP.mcntFPintF_FUNC(F配分印字) = True
+        CntFP.mcntFPstrL_NAME(F配分印字) = "F" & F配分印字
+        CntFP.mcntFPstrB_NAME(F配分印字) = "配分印字"
+        CntFP.mcntFPcolBColor(F配分印字) = gcolB配分印字
+        CntFP.mcntFPcolFColor(F配分印字) = gcolF配分印字
 
 
-        CntFP.mcntFPintF_FUNC(12) = True
-        CntFP.mcntFPstrL_NAME(12) = "F" & CStr(12)
-        CntFP.mcntFPstrB_NAME(12) = "実行"
-        CntFP.mcntFPcolBColor(12) = gcolB実行
-        CntFP.mcntFPcolFColor(12) = gcolF実行
+        CntFP.mcntFPintF_FUNC(F実行) = True
+        CntFP.mcntFPstrL_NAME(F実行) = "F" & F実行
+        CntFP.mcntFPstrB_NAME(F実行) = "実行"
+        CntFP.mcntFPcolBColor(F実行) = gcolB実行
+        CntFP.mcntFPcolFColor(F実行) = gcolF実行
 
         CntFP.cntsubFP_Disp(1)
         ' fnc明細集計 builds the columns and binds the grid, so the row colouring below has to come
@@ -278,7 +278,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
         Dim Pkeys(2) As DataColumn
         Dim objData(2) As Object
         Dim intKOSU As Integer
-        Dim ndx As Integer = 0
+        Dim intCnt As Integer = 0
 
         Cursor.Current = Cursors.WaitCursor
 
@@ -286,10 +286,10 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
         '   F1：終了 
         '----------------------------------------------------------------------------------------
         Select Case e
-            Case 1              '終了（F1:ﾌｧﾝｸｼｮﾝ）
+            Case F終了              '終了（F1:ﾌｧﾝｸｼｮﾝ）
                 Me.Close()
 
-            Case 3
+            Case F中止
                 mrs表8明細.Redraw = False
                 ' F3 sets every Ｆ cell below the TTL row to 0, head-office rows included. Data
                 ' columns 4, 7, 10 and so on are the Ｆ columns.
@@ -324,7 +324,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
             Case 7
             Case 8
 
-            Case 12             ' F12:本部返品登録
+            Case F実行             ' F12:本部返品登録
                 gobjCommDB.FncGET_MSG(157, 14)
                 If MsgBox(gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2, MsgBoxStyle.YesNo, "確認") <> vbYes Then
                     Exit Select
@@ -337,7 +337,7 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
                 mobjBunpai.mintTNMTNO = gintIni端末
                 mobjBunpai.mstrPGMID = gstrPGMID
 
-                ndx = 0
+                intCnt = 0
                 ' i steps through the 売 column of each SKU triple, and i + 2 is that SKU's Ｆ
                 ' allocation.
                 For i = 2 To mdtb明細.Columns.Count - 1 Step 3        ' サイズ
@@ -439,12 +439,12 @@ Public Class Frm本部SKU在庫ﾌｫﾛｰ表
 
                                 If blnExist Then
                                     blnSet = mobjBunpai.fnc分配_変更()
-                                    ' ndx counts records created or changed, not deletions, and is
+                                    ' intCnt counts records created or changed, not deletions, and is
                                     ' shown in the completion message.
-                                    ndx = ndx + 1
+                                    intCnt = intCnt + 1
                                 Else
                                     blnSet = mobjBunpai.fnc分配_新規()
-                                    ndx = ndx + 1
+                                    intCnt = intCnt + 1
                                 End If
                                 If blnSet = False Then
                                     gobjCommDB.FncGET_MSG(157, 20)      '　書込みＮＧ
@@ -468,10 +468,10 @@ END_WRITE:
                 ' it stays False and no completion message appears.
                 If blnSet = True Then
                     gobjCommDB.FncGET_MSG(157, 84)      '　分配移動集計処理完了
-                    CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & Format(ndx, "#0") & gobjCommDB.mstrMsg_2
+                    CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & Format(intCnt, "#0") & gobjCommDB.mstrMsg_2
                     CntFP.cntsubFP_Disp(5)
                 End If
-            Case 11
+            Case F配分印字
                 ' With Wait = True and Timeout = -1, Shell blocks this screen until SK5009 exits.
                 Shell(IO.Path.Combine(Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True, -1)
 
@@ -494,16 +494,16 @@ END_WRITE:
         ' after closing the form when no SKU is found.
         Dim ColNameSKU As String
         Dim Sales As Decimal
-        Dim uri As Decimal
+        Dim decSum As Decimal
         Dim dRow As DataRow
         Dim intRow As Integer
         Dim intTempo As Integer
-        Dim intTen, intJC, intDate, intED As Integer
+        Dim intColor, intSize, intDate, intED As Integer
         Dim Pkeys(2) As DataColumn
         Dim objData(2) As Object
 
         Dim intCnt As Integer
-        Dim lngOldSOK As Long = 0
+        Dim lngOldSYO As Long = 0
         Dim intOldTEN As Integer = 0
         Dim blnSYO As Boolean
 
@@ -565,7 +565,7 @@ END_WRITE:
             .gParaヒント(10).strHinto = " /*+ INDEX(zaitz zaitz_idx_1) */ "
 
             .gPara基本(26).blnWhereFlag = True
-            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.ToString.Trim
+            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.Trim
             .gstrHINBANTo = .gstrHINBANFrom
 
             gobj日付管理.mintStartDate = gintSTART_Date
@@ -623,15 +623,15 @@ END_WRITE:
         'ｼｽﾃﾑの月単位のデータを取得する
         With ProductObj
             .mintKaisya = gintIni会社
-            .mstrHINBAN = mFrmSK5017.txt品番From.Text.ToString.Trim
+            .mstrHINBAN = mFrmSK5017.txt品番From.Text.Trim
 
             .Fnc品番在庫一括取得(mdtb商品在庫)
 
             '本部在庫計算
-            For intCOL As Integer = 0 To mdtb商品在庫.Rows.Count - 1
-                objData(0) = CInt(mdtb商品在庫.Rows(intCOL).Item("TENPO"))
-                objData(1) = CInt(mdtb商品在庫.Rows(intCOL).Item("COLONO"))
-                objData(2) = CInt(mdtb商品在庫.Rows(intCOL).Item("SIZENO"))
+            For intZNO As Integer = 0 To mdtb商品在庫.Rows.Count - 1
+                objData(0) = CInt(mdtb商品在庫.Rows(intZNO).Item("TENPO"))
+                objData(1) = CInt(mdtb商品在庫.Rows(intZNO).Item("COLONO"))
+                objData(2) = CInt(mdtb商品在庫.Rows(intZNO).Item("SIZENO"))
 
                 '項目名(SKU)の表示
                 If (mdtbJAN.Columns.Count = 0) Then
@@ -650,13 +650,13 @@ END_WRITE:
                     dRow.Item("店舗") = CInt(objData(0))
                     dRow.Item("カラー") = CInt(objData(1))
                     dRow.Item("サイズ") = CInt(objData(2))
-                    dRow.Item("JAN") = CLng(mdtb商品在庫.Rows(intCOL).Item("CD"))
+                    dRow.Item("JAN") = CLng(mdtb商品在庫.Rows(intZNO).Item("CD"))
                     mdtbJAN.Rows.Add(dRow)
                 End If
                 '項目名の表示
                 objData(0) = 0
-                objData(1) = CInt(mdtb商品在庫.Rows(intCOL).Item("COLONO"))
-                objData(2) = CInt(mdtb商品在庫.Rows(intCOL).Item("SIZENO"))
+                objData(1) = CInt(mdtb商品在庫.Rows(intZNO).Item("COLONO"))
+                objData(2) = CInt(mdtb商品在庫.Rows(intZNO).Item("SIZENO"))
                 dRow = mdtbTTL.Rows.Find(objData)
                 If dRow Is Nothing Then
                     dRow = mdtbTTL.NewRow()
@@ -682,7 +682,7 @@ END_WRITE:
                 .mudtSYOHN(0).mlngCD = mFrm集計明細.gudtOutTable_1.Rows(intTNO).Item("GSYOHN")
                 ' The product lookup runs only when the store or product code changes from the
                 ' previous row. Otherwise blnSYO from the last lookup is reused.
-                If lngOldSOK <> .mudtSYOHN(0).mlngCD Or intOldTEN <> .mudtSYOHN(0).mintTENPO Then
+                If lngOldSYO <> .mudtSYOHN(0).mlngCD Or intOldTEN <> .mudtSYOHN(0).mintTENPO Then
                     blnSYO = .fnc商品_get
                 End If
                 If blnSYO = True Then
@@ -726,7 +726,7 @@ END_WRITE:
                     End If
                 End If
                 intOldTEN = .mudtSYOHN(0).mintTENPO
-                lngOldSOK = .mudtSYOHN(0).mlngCD
+                lngOldSYO = .mudtSYOHN(0).mlngCD
 
             Next
 
@@ -756,8 +756,7 @@ END_WRITE:
             Dim dtSort As DataTable = mdtbTTL.Clone
             ' Sorting by colour and then size keeps each colour's columns together, which
             ' subAddColumns needs to merge one colour header across its sizes.
-            Dim sort As String = "カラー, サイズ, 店舗"
-            view.Sort = sort
+            view.Sort = "カラー, サイズ, 店舗"
             For Each drView As DataRowView In view
                 dtSort.ImportRow(drView.Row)
             Next
@@ -772,8 +771,8 @@ END_WRITE:
             CntFP.cntsubFP_Disp(6)
 
             ColNameSKU = Nothing
-            intTen = -1
-            intJC = -1
+            intColor = -1
+            intSize = -1
             intTempo = 0
 
             For intTNO As Integer = 0 To mdtbTTL.Rows.Count - 1
@@ -782,21 +781,21 @@ END_WRITE:
                     .cntsubFP_Disp(6)
                 End With
 
-                If intTen <> CInt(mdtbTTL.Rows(intTNO).Item("カラー")) Or _
-                   intJC <> CInt(mdtbTTL.Rows(intTNO).Item("サイズ")) Then
+                If intColor <> CInt(mdtbTTL.Rows(intTNO).Item("カラー")) Or _
+                   intSize <> CInt(mdtbTTL.Rows(intTNO).Item("サイズ")) Then
 
-                    intTen = mdtbTTL.Rows(intTNO).Item("カラー")
-                    intJC = mdtbTTL.Rows(intTNO).Item("サイズ")
+                    intColor = mdtbTTL.Rows(intTNO).Item("カラー")
+                    intSize = mdtbTTL.Rows(intTNO).Item("サイズ")
 
-                    subAddColumns(intTen, intJC, ColNameSKU)
+                    subAddColumns(intColor, intSize, ColNameSKU)
                 End If
 
                 '売上数
                 Sales = mdtbTTL.Rows(intTNO).Item("売上数")
 
                 ' intTempo is 0, so every mdtbTTL amount lands on the TTL grid row.
-                uri = CDec(mdtb明細.Rows(intTempo).Item("売" & ColNameSKU)) + Sales
-                mdtb明細.Rows(intTempo).Item("売" & ColNameSKU) = uri
+                decSum = CDec(mdtb明細.Rows(intTempo).Item("売" & ColNameSKU)) + Sales
+                mdtb明細.Rows(intTempo).Item("売" & ColNameSKU) = decSum
 
             Next
 
@@ -812,12 +811,12 @@ END_WRITE:
             CntFP.cntsubFP_Disp(6)
 
             ColNameSKU = Nothing
-            intTen = -1
-            intJC = -1
+            intColor = -1
+            intSize = -1
 
             ReDim .mudtSYOHN(0)
             intOldTEN = 0
-            lngOldSOK = 0
+            lngOldSYO = 0
             ' This second pass puts each store's sales into its own row and skips rows of stores
             ' not on the grid. subAddColumns returns at once when the 売 column exists and only
             ' sets ColNameSKU.
@@ -836,40 +835,40 @@ END_WRITE:
                     .mudtSYOHN(0).mintKAISYA = gintIni会社
                     .mudtSYOHN(0).mintTENPO = mFrm集計明細.gudtOutTable_1.Rows(intTNO).Item("GTENPO")
                     .mudtSYOHN(0).mlngCD = mFrm集計明細.gudtOutTable_1.Rows(intTNO).Item("GSYOHN")
-                    If lngOldSOK <> .mudtSYOHN(0).mlngCD Or intOldTEN <> .mudtSYOHN(0).mintTENPO Then
+                    If lngOldSYO <> .mudtSYOHN(0).mlngCD Or intOldTEN <> .mudtSYOHN(0).mintTENPO Then
                         blnSYO = .fnc商品_get
                     End If
                     If blnSYO = True Then
-                        If intTen <> .mudtSYOHN(0).mintCOLONO Or _
-                           intJC <> .mudtSYOHN(0).mintSIZENO Then
+                        If intColor <> .mudtSYOHN(0).mintCOLONO Or _
+                           intSize <> .mudtSYOHN(0).mintSIZENO Then
 
-                            intTen = .mudtSYOHN(0).mintCOLONO
-                            intJC = .mudtSYOHN(0).mintSIZENO
+                            intColor = .mudtSYOHN(0).mintCOLONO
+                            intSize = .mudtSYOHN(0).mintSIZENO
 
-                            Call subAddColumns(intTen, intJC, ColNameSKU)
+                            Call subAddColumns(intColor, intSize, ColNameSKU)
                         End If
 
                         Sales = mFrm集計明細.gudtOutTable_1.Rows(intTNO).Item("TOT1_KOSU")
-                        uri = CDec(dRow.Item("売" & ColNameSKU)) + Sales
-                        dRow.Item("売" & ColNameSKU) = uri
+                        decSum = CDec(dRow.Item("売" & ColNameSKU)) + Sales
+                        dRow.Item("売" & ColNameSKU) = decSum
                         dRow.Item("Ｆ" & ColNameSKU) = 0
                     End If
                 End If
                 intOldTEN = .mudtSYOHN(0).mintTENPO
-                lngOldSOK = .mudtSYOHN(0).mlngCD
+                lngOldSYO = .mudtSYOHN(0).mlngCD
             Next
 
             Pkeys(0) = mdtb明細.Columns("店舗")
             ' 在 is set to ZKOSU for every store shown that has a stock row. The column name is
             ' built the same way as in subAddColumns.
-            For intCOL As Integer = 0 To mdtb商品在庫.Rows.Count - 1
-                objData(0) = CInt(mdtb商品在庫.Rows(intCOL).Item("TENPO"))
+            For intZNO As Integer = 0 To mdtb商品在庫.Rows.Count - 1
+                objData(0) = CInt(mdtb商品在庫.Rows(intZNO).Item("TENPO"))
                 dRow = mdtb明細.Rows.Find(objData)
                 '項目名の表示
                 If (dRow IsNot Nothing) Then
-                    ColNameSKU = Format(mdtb商品在庫.Rows(intCOL).Item("COLONO"), "0000") & _
-                                 Format(mdtb商品在庫.Rows(intCOL).Item("SIZENO"), "0000")
-                    dRow.Item("在" & ColNameSKU) = CDec(mdtb商品在庫.Rows(intCOL).Item("ZKOSU"))
+                    ColNameSKU = Format(mdtb商品在庫.Rows(intZNO).Item("COLONO"), "0000") & _
+                                 Format(mdtb商品在庫.Rows(intZNO).Item("SIZENO"), "0000")
+                    dRow.Item("在" & ColNameSKU) = CDec(mdtb商品在庫.Rows(intZNO).Item("ZKOSU"))
                 End If
             Next
 
@@ -878,11 +877,11 @@ END_WRITE:
         ' TTL 在 is the sum over all store rows, head-office rows included. Data columns 3, 6, 9
         ' and so on are the 在 columns.
         For intColumn As Integer = 3 To mdtb明細.Columns.Count - 1 Step 3
-            uri = 0
+            decSum = 0
             For intTNO As Integer = 1 To mdtb明細.Rows.Count - 1
-                uri += CDec(mdtb明細.Rows(intTNO).Item(intColumn))
+                decSum += CDec(mdtb明細.Rows(intTNO).Item(intColumn))
             Next
-            mdtb明細.Rows(0).Item(intColumn) = uri
+            mdtb明細.Rows(0).Item(intColumn) = decSum
         Next
 
         'FCit -1 => FCIT；本部出庫数　⇒　本部在庫減少
@@ -902,8 +901,8 @@ END_WRITE:
         For intRow = 0 To mintJLine.Length - 1
             row1 = mdtb明細.Rows(mintJLine(intRow))
             For intColumn As Integer = 2 To mdtb明細.Columns.Count - 1 Step 3
-                uri = CDec(mdtb明細.Rows(0).Item(intColumn + 2)) + CDec(row1.Item(intColumn + 1))
-                mdtb明細.Rows(0).Item(intColumn + 2) = uri
+                decSum = CDec(mdtb明細.Rows(0).Item(intColumn + 2)) + CDec(row1.Item(intColumn + 1))
+                mdtb明細.Rows(0).Item(intColumn + 2) = decSum
             Next
         Next
 
@@ -1033,13 +1032,13 @@ END_WRITE:
                     .ColumnHeaders(i, 1).Caption = dRow("NM").ToString.Trim
                 End If
 
-                .ColumnHeaders(i, 2).Caption = gudt項目Data(25).mstrName.Trim
-                .ColumnHeaders(i + 1, 2).Caption = gudt項目Data(26).mstrName.Trim
-                .ColumnHeaders(i + 2, 2).Caption = gudt項目Data(27).mstrName.Trim
+                .ColumnHeaders(i, 2).Caption = gudt項目Data(C_表8売上).mstrName.Trim
+                .ColumnHeaders(i + 1, 2).Caption = gudt項目Data(C_表8在庫).mstrName.Trim
+                .ColumnHeaders(i + 2, 2).Caption = gudt項目Data(ColTable8Follow).mstrName.Trim
 
-                .ColumnHeaders.SetColumnWidth(i, gudt項目Data(25).mintPosX)
-                .ColumnHeaders.SetColumnWidth(i + 1, gudt項目Data(26).mintPosX)
-                .ColumnHeaders.SetColumnWidth(i + 2, gudt項目Data(27).mintPosX)
+                .ColumnHeaders.SetColumnWidth(i, gudt項目Data(C_表8売上).mintPosX)
+                .ColumnHeaders.SetColumnWidth(i + 1, gudt項目Data(C_表8在庫).mintPosX)
+                .ColumnHeaders.SetColumnWidth(i + 2, gudt項目Data(ColTable8Follow).mintPosX)
 
                 .Cells(i, 0).DataField = "売" & ColName
                 .Cells(i + 1, 0).DataField = "在" & ColName
@@ -1236,7 +1235,7 @@ END_WRITE:
         If e.KeyCode = Keys.ShiftKey Then
             ' Shift switches the panel to display mode 2 while held, and KeyUp restores mode 1.
             CntFP.cntsubFP_Disp(2)
-        ElseIf e.KeyCode >= 112 And e.KeyCode <= 135 Then
+        ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
             ' Key codes 112 to 135 are F1 to F24, so KeyCode - 111 gives the key number (F12 = 123
             ' - 111 = 12). KeyPreview lets these keys reach the form before the grid.
             CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
