@@ -55,7 +55,7 @@ Public Class Frm店間SKU移動表
 
   Private Sub Frm店間SKU移動表_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-    Dim rowKey(0) As GrapeCity.Win.ElTabelle.MKeyAction
+    Dim AryMAction(0) As GrapeCity.Win.ElTabelle.MKeyAction
     Dim jj As Integer
 
     Cursor.Current = Cursors.WaitCursor
@@ -68,10 +68,10 @@ Public Class Frm店間SKU移動表
     mintCol = 0
 
     mrs表9明細.Visible = False
-    If gudt項目Data(28).mintFlag <> 0 Then
+    If gudt項目Data(C_表9明細).mintFlag <> 0 Then
       mrs表9明細.Visible = True
-      mrs表9明細.Top = gudt項目Data(28).mintPosY
-      mrs表9明細.Left = gudt項目Data(28).mintPosX
+      mrs表9明細.Top = gudt項目Data(C_表9明細).mintPosY
+      mrs表9明細.Left = gudt項目Data(C_表9明細).mintPosX
     End If
     mrs表9明細.CornerHeaders.SetColumnWidth(0, 100)
 
@@ -111,7 +111,7 @@ Public Class Frm店間SKU移動表
 
     ' All-stores mode (99999) with flag 10 or 11 takes every group ticked in the store selection.
     ' Otherwise only the group of the single store entered is used.
-    If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+    If gintIni処理店舗 = C_AllTenpo And (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
       For ii As Integer = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
         If gFrm店舗選択.mudtGROUP_SET(ii).blnGSEL Then
           If mintGroup Is Nothing Then
@@ -182,16 +182,16 @@ Public Class Frm店間SKU移動表
     Next
 
     'セルカーソルを１セルずつにする
-    rowKey(0) = GrapeCity.Win.ElTabelle.MKeyAction.EnterCell
+    AryMAction(0) = GrapeCity.Win.ElTabelle.MKeyAction.EnterCell
 
-    mrs表9明細.Shortcuts.Add(Keys.Enter, rowKey)
+    mrs表9明細.Shortcuts.Add(Keys.Enter, AryMAction)
 
   End Sub
 
   Private Sub Frm店間SKU移動表_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
     'タイトル取得
-    gHeaderTitle = gudt項目Data(28).mstrMemo1.TrimEnd
+    gHeaderTitle = gudt項目Data(C_表9明細).mstrMemo1.TrimEnd
     '----------------------------------------------------------
     ' 画面項目設定
     '----------------------------------------------------------
@@ -217,32 +217,32 @@ Public Class Frm店間SKU移動表
     CntFP.mcntFPintF_FUNC(0) = True
 
     '-- F1:戻る
-    CntFP.mcntFPintF_FUNC(1) = True
-    CntFP.mcntFPstrL_NAME(1) = "F" & 1
-    CntFP.mcntFPstrB_NAME(1) = "戻る"
-    CntFP.mcntFPcolBColor(1) = Color.LightCoral
-    CntFP.mcntFPcolFColor(1) = Color.Black
+    CntFP.mcntFPintF_FUNC(F終了) = True
+    CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+    CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+    CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+    CntFP.mcntFPcolFColor(F終了) = Color.Black
 
     '-- F3:中止
-    CntFP.mcntFPintF_FUNC(3) = True
-    CntFP.mcntFPstrL_NAME(3) = "F" & 3
-    CntFP.mcntFPstrB_NAME(3) = "中止"
-    CntFP.mcntFPcolBColor(3) = Color.LightPink
-    CntFP.mcntFPcolFColor(3) = Color.Red
+    CntFP.mcntFPintF_FUNC(F中止) = True
+    CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+    CntFP.mcntFPstrB_NAME(F中止) = "中止"
+    CntFP.mcntFPcolBColor(F中止) = Color.LightPink
+    CntFP.mcntFPcolFColor(F中止) = Color.Red
 
     '-- F11:配分印字
-    CntFP.mcntFPintF_FUNC(11) = True
-    CntFP.mcntFPstrL_NAME(11) = "F" & 11
-    CntFP.mcntFPstrB_NAME(11) = "配分印字"
-    CntFP.mcntFPcolBColor(11) = gcolB配分印字
-    CntFP.mcntFPcolFColor(11) = gcolF配分印字
+    CntFP.mcntFPintF_FUNC(F配分印字) = True
+    CntFP.mcntFPstrL_NAME(F配分印字) = "F" & F配分印字
+    CntFP.mcntFPstrB_NAME(F配分印字) = "配分印字"
+    CntFP.mcntFPcolBColor(F配分印字) = gcolB配分印字
+    CntFP.mcntFPcolFColor(F配分印字) = gcolF配分印字
 
     '-- F12:実行
-    CntFP.mcntFPintF_FUNC(12) = True
-    CntFP.mcntFPstrL_NAME(12) = "F" & 12
-    CntFP.mcntFPstrB_NAME(12) = "実行"
-    CntFP.mcntFPcolBColor(12) = gcolB実行
-    CntFP.mcntFPcolFColor(12) = gcolF実行
+    CntFP.mcntFPintF_FUNC(F実行) = True
+    CntFP.mcntFPstrL_NAME(F実行) = "F" & F実行
+    CntFP.mcntFPstrB_NAME(F実行) = "実行"
+    CntFP.mcntFPcolBColor(F実行) = gcolB実行
+    CntFP.mcntFPcolFColor(F実行) = gcolF実行
 
     CntFP.cntsubFP_Disp(1)
 
@@ -271,14 +271,14 @@ Public Class Frm店間SKU移動表
     Dim ret As Boolean
     Dim ii As Integer
     Dim dr As DataRow
-    Dim jikl(2) As Object
+    Dim key入力(2) As Object
 
     Cursor.Current = Cursors.WaitCursor
 
     Select Case e
-      Case 1  '戻る
+      Case F終了  '戻る
         Me.Close()
-      Case 3  '中止
+      Case F中止  '中止
         mrs表9明細.Redraw = False
         ' Resets every planned transfer, total row included. For each group, 出 and 入 become 0 and
         ' 後 returns to 前. The loop starts at data column 4, the first 出.
@@ -314,7 +314,7 @@ Public Class Frm店間SKU移動表
       Case 6  'F6:次検索
       Case 7  'F7:前テーブル
       Case 8  'F8:次テーブル
-      Case 12   '実行
+      Case F実行   '実行
         '確認メッセージ
         gobjCommDB.FncGET_MSG(157, 14)
         If MsgBox(gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2, MsgBoxStyle.YesNo, "確認") = MsgBoxResult.Yes Then
@@ -367,16 +367,16 @@ Public Class Frm店間SKU移動表
                 .mudtBUNPAI(0).mintTENPO = CInt(mobj移動先設定.gdtb移動.Rows(ii).Item(0))
                 .mudtBUNPAI(0).mintMGYO = 0
                 .mudtBUNPAI(0).mintGYO = 1
-                .mudtBUNPAI(0).mstrHINBAN = (mFrmSK5017.txt品番From.Text).TrimEnd
+                .mudtBUNPAI(0).mstrHINBAN = mFrmSK5017.txt品番From.Text.TrimEnd
                 .mudtBUNPAI(0).mintCOLONO = CInt(mobj移動先設定.gdtb移動.Rows(ii).Item(2))
                 .mudtBUNPAI(0).mintSIZENO = CInt(mobj移動先設定.gdtb移動.Rows(ii).Item(3))
 
-                jikl(0) = .mudtBUNPAI(0).mintTENPO
-                jikl(1) = .mudtBUNPAI(0).mintCOLONO
-                jikl(2) = .mudtBUNPAI(0).mintSIZENO
+                key入力(0) = .mudtBUNPAI(0).mintTENPO
+                key入力(1) = .mudtBUNPAI(0).mintCOLONO
+                key入力(2) = .mudtBUNPAI(0).mintSIZENO
                 ' The JAN is looked up by source store, colour and size; with no match, 0 is
                 ' written.
-                dr = mdtbJAN.Rows.Find(jikl)
+                dr = mdtbJAN.Rows.Find(key入力)
                 If dr Is Nothing Then
                   .mudtBUNPAI(0).mlngJAN = 0
                 Else
@@ -427,7 +427,7 @@ Public Class Frm店間SKU移動表
           End With
         End If
 
-      Case 11   '印字
+      Case F配分印字   '印字
         ' Shell waits until the print program exits before the form continues.
         Shell(IO.Path.Combine(Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True)
     End Select
@@ -447,7 +447,6 @@ Public Class Frm店間SKU移動表
     Dim wView As DataView
     Dim wViewROW As DataRowView
     Dim outDTB As DataTable
-    Dim outSortStr As String
 
     Dim rowX As DataRow
     Dim dtcPrim(2) As DataColumn
@@ -455,7 +454,7 @@ Public Class Frm店間SKU移動表
     Dim intRowCNT As Integer
 
     Dim chkTENPOld As Integer
-    Dim chkGYOMUCDOld As Long
+    Dim chkSYOHNOld As Long
 
     Dim GTENPO As Integer
     Dim GCOLOR As Integer
@@ -463,7 +462,7 @@ Public Class Frm店間SKU移動表
     Dim dtc(0) As DataColumn
     Dim rkey1(0) As Object
 
-    chkTENPOld = 0 : chkGYOMUCDOld = 0
+    chkTENPOld = 0 : chkSYOHNOld = 0
 
     CntFP.mcntFPintPbar(0) = 20
     CntFP.mcntFPintPbar(1) = 1
@@ -517,7 +516,7 @@ Public Class Frm店間SKU移動表
       .gParaヒント(10).strHinto = " /*+ INDEX(zaitz zaitz_idx_1) */ "
       '品番
       .gPara基本(26).blnWhereFlag = True
-      .gstrHINBANFrom = CStr(mFrmSK5017.txt品番From.Text).Trim
+      .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.Trim
       .gstrHINBANTo = .gstrHINBANFrom
       '日付
       gobj日付管理.mintStartDate = gintSTART_Date
@@ -571,7 +570,7 @@ Public Class Frm店間SKU移動表
     mdtbTTL.PrimaryKey = dtcPrim
 
     ProductObj.mintKaisya = gintIni会社
-    ProductObj.mstrHINBAN = CStr(mFrmSK5017.txt品番From.Text).Trim
+    ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.Trim
     ProductObj.Fnc品番在庫一括取得(mdtb商品在庫)
 
 
@@ -604,7 +603,7 @@ Public Class Frm店間SKU移動表
         mdtbJAN.Rows.Add(rowX)
       End If
 
-      rkey(0) = CInt(0)
+      rkey(0) = 0
       rkey(1) = CInt(mdtb商品在庫.Rows(ii).Item("COLONO"))
       rkey(2) = CInt(mdtb商品在庫.Rows(ii).Item("SIZENO"))
       rowX = mdtbTTL.Rows.Find(rkey)
@@ -636,7 +635,7 @@ Public Class Frm店間SKU移動表
 
       ' The product lookup runs only when store or product code differs from the previous row.
       ' Otherwise rtn and the colour and size from the last lookup are reused.
-      If chkGYOMUCDOld <> ProductObj.mudtSYOHN(0).mlngCD Or _
+      If chkSYOHNOld <> ProductObj.mudtSYOHN(0).mlngCD Or _
       chkTENPOld <> ProductObj.mudtSYOHN(0).mintTENPO Then
         rtn = ProductObj.fnc商品_get()
       End If
@@ -665,11 +664,11 @@ Public Class Frm店間SKU移動表
           rowX.Item("店舗") = CInt(rkey(0))
           rowX.Item("カラー") = CInt(rkey(1))
           rowX.Item("サイズ") = CInt(rkey(2))
-          rowX.Item("JAN") = CLng(ProductObj.mudtSYOHN(0).mlngCD)
+          rowX.Item("JAN") = ProductObj.mudtSYOHN(0).mlngCD
           mdtbJAN.Rows.Add(rowX)
         End If
 
-        rkey(0) = CInt(0)
+        rkey(0) = 0
         rowX = mdtbTTL.Rows.Find(rkey)
         If rowX Is Nothing Then
           rowX = mdtbTTL.NewRow
@@ -684,7 +683,7 @@ Public Class Frm店間SKU移動表
 
       End If
       chkTENPOld = ProductObj.mudtSYOHN(0).mintTENPO
-      chkGYOMUCDOld = ProductObj.mudtSYOHN(0).mlngCD
+      chkSYOHNOld = ProductObj.mudtSYOHN(0).mlngCD
 
     Next
 
@@ -705,9 +704,8 @@ Public Class Frm店間SKU移動表
     ' in order, which the merged colour headers need. Clone keeps the columns and key.
     wView = mdtbTTL.DefaultView
     outDTB = mdtbTTL.Clone
-    outSortStr = "カラー, サイズ, 店舗"
 
-    wView.Sort = outSortStr
+    wView.Sort = "カラー, サイズ, 店舗"
     For Each wViewROW In wView
       outDTB.ImportRow(wViewROW.Row)
     Next wViewROW
@@ -746,8 +744,8 @@ Public Class Frm店間SKU移動表
       Qty1 = CDec(mdtbTTL.Rows(ccIDX).Item("売上数"))
 
 
-      Qty2 = CDec(mdtb明細.Rows(CInt(ii)).Item("売" & strwk)) + Qty1
-      mdtb明細.Rows(CInt(ii)).Item("売" & strwk) = Qty2
+      Qty2 = CDec(mdtb明細.Rows(ii).Item("売" & strwk)) + Qty1
+      mdtb明細.Rows(ii).Item("売" & strwk) = Qty2
 
     Next
 
@@ -767,7 +765,7 @@ Public Class Frm店間SKU移動表
     ReDim ProductObj.mudtSYOHN(0)
 
     chkTENPOld = 0
-    chkGYOMUCDOld = 0
+    chkSYOHNOld = 0
     ' Stores outside the selected groups have no row in mdtb明細 and are skipped.
     For ii = 0 To mFrm集計明細.gudtOutTable_1.Rows.Count - 1
       CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + 1
@@ -782,7 +780,7 @@ Public Class Frm店間SKU移動表
         ProductObj.mudtSYOHN(0).mintTENPO = GTENPO
         ProductObj.mudtSYOHN(0).mlngCD = CLng(mFrm集計明細.gudtOutTable_1.Rows(ii).Item("GSYOHN"))
 
-        If chkGYOMUCDOld <> ProductObj.mudtSYOHN(0).mlngCD Or _
+        If chkSYOHNOld <> ProductObj.mudtSYOHN(0).mlngCD Or _
           chkTENPOld <> ProductObj.mudtSYOHN(0).mintTENPO Then
           rtn = ProductObj.fnc商品_get()
         End If
@@ -811,7 +809,7 @@ Public Class Frm店間SKU移動表
 
       End If
       chkTENPOld = ProductObj.mudtSYOHN(0).mintTENPO
-      chkGYOMUCDOld = ProductObj.mudtSYOHN(0).mlngCD
+      chkSYOHNOld = ProductObj.mudtSYOHN(0).mlngCD
     Next
 
     ReDim ProductObj.mudtSYOHN(-1)
@@ -969,16 +967,16 @@ Public Class Frm店間SKU移動表
       End If
 
       '３段目：項目名
-      .ColumnHeaders(ii + 0, 2).Caption = gudt項目Data(29).mstrName.Trim
-      .ColumnHeaders(ii + 1, 2).Caption = gudt項目Data(30).mstrName.Trim
-      .ColumnHeaders(ii + 2, 2).Caption = gudt項目Data(31).mstrName.Trim
-      .ColumnHeaders(ii + 3, 2).Caption = gudt項目Data(32).mstrName.Trim
-      .ColumnHeaders(ii + 4, 2).Caption = gudt項目Data(33).mstrName.Trim
-      .ColumnHeaders.SetColumnWidth(ii + 0, gudt項目Data(29).mintPosX)
-      .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(30).mintPosX)
-      .ColumnHeaders.SetColumnWidth(ii + 2, gudt項目Data(31).mintPosX)
-      .ColumnHeaders.SetColumnWidth(ii + 3, gudt項目Data(32).mintPosX)
-      .ColumnHeaders.SetColumnWidth(ii + 4, gudt項目Data(33).mintPosX)
+      .ColumnHeaders(ii + 0, 2).Caption = gudt項目Data(C_表9売上).mstrName.Trim
+      .ColumnHeaders(ii + 1, 2).Caption = gudt項目Data(C_表9前在).mstrName.Trim
+      .ColumnHeaders(ii + 2, 2).Caption = gudt項目Data(C_表9移動出).mstrName.Trim
+      .ColumnHeaders(ii + 3, 2).Caption = gudt項目Data(C_表9移動入).mstrName.Trim
+      .ColumnHeaders(ii + 4, 2).Caption = gudt項目Data(C_表9後在).mstrName.Trim
+      .ColumnHeaders.SetColumnWidth(ii + 0, gudt項目Data(C_表9売上).mintPosX)
+      .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(C_表9前在).mintPosX)
+      .ColumnHeaders.SetColumnWidth(ii + 2, gudt項目Data(C_表9移動出).mintPosX)
+      .ColumnHeaders.SetColumnWidth(ii + 3, gudt項目Data(C_表9移動入).mintPosX)
+      .ColumnHeaders.SetColumnWidth(ii + 4, gudt項目Data(C_表9後在).mintPosX)
       '****************************************************
       '５．Ｍｕｌｔｉ_Data定義
       '****************************************************
@@ -1083,7 +1081,7 @@ Public Class Frm店間SKU移動表
 
     ' The 前 column name is one prefix character plus colour and size, four digits each;
     ' "前00120034" gives colour 12, size 34.
-    strwk = Mid(mdtb明細.Columns(ii + 1).ColumnName.ToString, 2, 8)
+    strwk = Mid(mdtb明細.Columns(ii + 1).ColumnName, 2, 8)
     mobj移動先設定.gintColor = CInt(Mid(strwk, 1, 4))
     mobj移動先設定.gintSize = CInt(Mid(strwk, 5, 4))
     mobj移動先設定.dgv移動先店舗.Rows.Clear()

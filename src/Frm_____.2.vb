@@ -55,7 +55,7 @@ Public Class Frm移動先設定
 
     Private Sub Frm移動先設定_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim dr移動 As DataRow
-        Dim strKey(3) As Object
+        Dim objKey(3) As Object
         Dim intIdx As Integer
         Dim intSousu As Integer = 0
 
@@ -81,13 +81,13 @@ Public Class Frm移動先設定
                     dgv移動先店舗.Rows(intIdx).Cells(1).Value = mdtb店舗.Rows(i).Item("店舗CD")
                 End If
 
-                strKey(0) = CInt(txt移動元店舗.Text)
-                strKey(1) = CInt(mdtb店舗.Rows(i).Item("店舗CD"))
-                strKey(2) = gintColor
-                strKey(3) = gintSize
+                objKey(0) = CInt(txt移動元店舗.Text)
+                objKey(1) = CInt(mdtb店舗.Rows(i).Item("店舗CD"))
+                objKey(2) = gintColor
+                objKey(3) = gintSize
                 ' Find needs gdtb移動 to have a four-column primary key in this order: source,
                 ' destination, colour, size.
-                dr移動 = gdtb移動.Rows.Find(strKey)
+                dr移動 = gdtb移動.Rows.Find(objKey)
                 If dr移動 Is Nothing Then
                     dgv移動先店舗.Rows(intIdx).Cells(2).Value = 0
                 Else
@@ -108,14 +108,14 @@ Public Class Frm移動先設定
     '実行ボタン
     Private Sub cmdExec_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdExec.Click
         Dim dr移動 As DataRow
-        Dim strKey(3) As Object
+        Dim objKey(3) As Object
 
         For intIdx As Integer = 0 To dgv移動先店舗.Rows.Count - 1
-            strKey(0) = CInt(txt移動元店舗.Text)
-            strKey(1) = CInt(dgv移動先店舗.Item(1, intIdx).Value)
-            strKey(2) = gintColor
-            strKey(3) = gintSize
-            dr移動 = gdtb移動.Rows.Find(strKey)
+            objKey(0) = CInt(txt移動元店舗.Text)
+            objKey(1) = CInt(dgv移動先店舗.Item(1, intIdx).Value)
+            objKey(2) = gintColor
+            objKey(3) = gintSize
+            dr移動 = gdtb移動.Rows.Find(objKey)
             If dr移動 Is Nothing Then
                 ' A new transfer row is created only for a nonzero quantity. An existing row is
                 ' overwritten, even with zero.

@@ -64,10 +64,10 @@ Public Class Frm店間移動表
 
 #Region "frmSK5017_Load_コントロール位置制御"
         mrs表5明細.Visible = False
-        If gudt項目Data(15).mintFlag <> 0 Then
+        If gudt項目Data(C_表5明細).mintFlag <> 0 Then
             mrs表5明細.Visible = True
-            mrs表5明細.Top = gudt項目Data(15).mintPosY
-            mrs表5明細.Left = gudt項目Data(15).mintPosX
+            mrs表5明細.Top = gudt項目Data(C_表5明細).mintPosY
+            mrs表5明細.Left = gudt項目Data(C_表5明細).mintPosX
         End If
 
         mrs表5明細.CornerHeaders.SetColumnWidth(0, 100)
@@ -89,11 +89,11 @@ Public Class Frm店間移動表
         Next
         mdtb明細.Columns.Add("店舗CD", System.Type.GetType("System.Int32"))
         mdtb明細.Columns.Add("店舗名", System.Type.GetType("System.String"))
-        Dim ddd As DataRow
-        ddd = mdtb明細.NewRow()
-        ddd("店舗CD") = 0
-        ddd("店舗名") = "ＴＴＬ"
-        mdtb明細.Rows.Add(ddd)
+        Dim dr As DataRow
+        dr = mdtb明細.NewRow()
+        dr("店舗CD") = 0
+        dr("店舗名") = "ＴＴＬ"
+        mdtb明細.Rows.Add(dr)
 
         If mdtb店舗.Columns.Count = 0 Then
             mdtb店舗.Columns.Add("店舗CD", System.Type.GetType("System.Int32"))
@@ -104,7 +104,7 @@ Public Class Frm店間移動表
 
         ' With store 99999 and flag 10 or 11, the groups come from the selection screen; otherwise
         ' only the group of the store in txt店舗From is used.
-        If gintIni処理店舗 = 99999 And (gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11) Then
+        If gintIni処理店舗 = C_AllTenpo And (gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11) Then
             For ii As Integer = 0 To gFrm店舗選択.mudtGROUP_SET.Length - 1
                 If gFrm店舗選択.mudtGROUP_SET(ii).blnGSEL = True Then
                     If mintGroup Is Nothing Then
@@ -173,7 +173,7 @@ Public Class Frm店間移動表
     Private Sub Frm店別色別売上在庫数_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim ii As Integer
 
-        gHeaderTitle = gudt項目Data(15).mstrMemo1.TrimEnd()
+        gHeaderTitle = gudt項目Data(C_表5明細).mstrMemo1.TrimEnd()
         CntHP.mcntHP_Init()
         CntHP.mcntHP_NAME(0) = gHeaderTitle
 
@@ -189,29 +189,29 @@ Public Class Frm店間移動表
 
         CntFP.mcntFP_Init()
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
+        CntFP.mcntFPintF_FUNC(F終了) = True
 
-        CntFP.mcntFPstrL_NAME(1) = "F" & 1
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
-        CntFP.mcntFPintF_FUNC(3) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = System.Drawing.Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = System.Drawing.Color.Black
+        CntFP.mcntFPintF_FUNC(F中止) = True
 
-        CntFP.mcntFPstrL_NAME(3) = "F" & 3
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-        CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = System.Drawing.Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = System.Drawing.Color.Red
 
-        CntFP.mcntFPintF_FUNC(11) = True
-        CntFP.mcntFPstrL_NAME(11) = "F" & 11
-        CntFP.mcntFPstrB_NAME(11) = "配分印字"
-        CntFP.mcntFPcolBColor(11) = gcolB配分印字
-        CntFP.mcntFPcolFColor(11) = gcolF配分印字
-        CntFP.mcntFPintF_FUNC(12) = True
-        CntFP.mcntFPstrL_NAME(12) = "F" & 12
-        CntFP.mcntFPstrB_NAME(12) = "実行"
-        CntFP.mcntFPcolBColor(12) = gcolB実行
-        CntFP.mcntFPcolFColor(12) = gcolF実行
+        CntFP.mcntFPintF_FUNC(F配分印字) = True
+        CntFP.mcntFPstrL_NAME(F配分印字) = "F" & F配分印字
+        CntFP.mcntFPstrB_NAME(F配分印字) = "配分印字"
+        CntFP.mcntFPcolBColor(F配分印字) = gcolB配分印字
+        CntFP.mcntFPcolFColor(F配分印字) = gcolF配分印字
+        CntFP.mcntFPintF_FUNC(F実行) = True
+        CntFP.mcntFPstrL_NAME(F実行) = "F" & F実行
+        CntFP.mcntFPstrB_NAME(F実行) = "実行"
+        CntFP.mcntFPcolBColor(F実行) = gcolB実行
+        CntFP.mcntFPcolFColor(F実行) = gcolF実行
 
         CntFP.cntsubFP_Disp(1)
 
@@ -246,9 +246,9 @@ Public Class Frm店間移動表
     End Sub
 
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
-        Dim tDate As Boolean, tUndo As Boolean
+        Dim rtn As Boolean, ret As Boolean
         Dim ii As Integer
-        Dim drDEL As DataRow
+        Dim dr As DataRow
 
         Dim key入力(2) As Object
 
@@ -256,9 +256,9 @@ Public Class Frm店間移動表
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
         Select Case e
-            Case 1 'F1 戻る
+            Case F終了 'F1 戻る
                 Me.Close()
-            Case 3 'F3 中止
+            Case F中止 'F3 中止
                 'イベントを発生させない
                 mblnCalcCancel = True
                 'Redrawを停止
@@ -295,7 +295,7 @@ Public Class Frm店間移動表
 
         Select Case e
             Case 5, 6, 7, 8
-            Case 12 '実行
+            Case F実行 '実行
 
                 gobjCommDB.FncGET_MSG(157, 14)
                 If MsgBox(gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2, vbYesNo, "確認") = vbYes Then
@@ -322,19 +322,19 @@ Public Class Frm店間移動表
                             End If
                             ' The read result decides below whether an existing record is deleted
                             ' or changed, or a new one is created.
-                            tDate = .Fnc分配_Read("")
+                            rtn = .Fnc分配_Read("")
 
                             ' A zero quantity means the transfer was cancelled or reduced to
                             ' nothing. Its record is deleted only when the read found one.
                             If CInt(mobj移動先設定.gdtb移動.Rows(kk)("移動入")) = 0 Then
-                                If tDate = True Then
-                                    tUndo = .fnc分配_削除()
-                                    If tUndo = False Then
+                                If rtn = True Then
+                                    ret = .fnc分配_削除()
+                                    If ret = False Then
                                         gobjCommDB.FncGET_MSG(157, 20)
                                         CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
                                         CntFP.cntsubFP_Disp(5)
                                         ' A failure stops the loop. Later rows are not sent, and
-                                        ' tUndo stays False, so no row is dropped below and the
+                                        ' ret stays False, so no row is dropped below and the
                                         ' count message is not shown.
                                         Exit For
                                     End If
@@ -359,20 +359,20 @@ Public Class Frm店間移動表
                                 key入力(2) = .mudtBUNPAI(0).mintSIZENO
                                 ' The JAN is looked up by source store, colour and size; when
                                 ' nothing matches, 0 is sent.
-                                drDEL = mdtbJAN.Rows.Find(key入力)
-                                If drDEL Is Nothing Then
+                                dr = mdtbJAN.Rows.Find(key入力)
+                                If dr Is Nothing Then
                                     .mudtBUNPAI(0).mlngJAN = 0
                                 Else
-                                    .mudtBUNPAI(0).mlngJAN = drDEL("JAN")
+                                    .mudtBUNPAI(0).mlngJAN = dr("JAN")
                                 End If
                                 .mudtBUNPAI(0).mintOUTTENPO = mobj移動先設定.gdtb移動.Rows(kk)(1)
                                 .mudtBUNPAI(0).mintKOSU = mobj移動先設定.gdtb移動.Rows(kk)(4)
-                                If tDate = True Then
-                                    tUndo = .fnc分配_変更()
+                                If rtn = True Then
+                                    ret = .fnc分配_変更()
                                 Else
-                                    tUndo = .fnc分配_新規()
+                                    ret = .fnc分配_新規()
                                 End If
-                                If tUndo = False Then
+                                If ret = False Then
                                     gobjCommDB.FncGET_MSG(157, 20)
                                     CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
                                     CntFP.cntsubFP_Disp(5)
@@ -384,20 +384,20 @@ Public Class Frm店間移動表
                         ' Zero-quantity rows are dropped only when the last write succeeded, so
                         ' the rows left are the transfers still in effect. After an early stop they
                         ' stay, and the next F12 deletes their saved records.
-                        If tUndo = True Then
+                        If ret = True Then
                             With mobj移動先設定.gdtb移動
                                 For kk As Integer = .Rows.Count - 1 To 0 Step -1
                                     If CInt(.Rows(kk)("移動入")) = 0 Then
-                                        drDEL = .Rows(kk)
-                                        .Rows.Remove(drDEL)
+                                        dr = .Rows(kk)
+                                        .Rows.Remove(dr)
                                     End If
                                 Next
                             End With
                         End If
 
-                        ' With no transfer rows, tUndo keeps its initial False and no message
+                        ' With no transfer rows, ret keeps its initial False and no message
                         ' appears.
-                        If tUndo = True Then
+                        If ret = True Then
                             gobjCommDB.FncGET_MSG(157, 84)
                             ' The message is Msg_1, then the number of remaining transfers, then
                             ' Msg_2.
@@ -412,7 +412,7 @@ Public Class Frm店間移動表
 
                 End If
 
-            Case 11
+            Case F配分印字
                 ' The last argument makes Shell wait until the program exits, so this screen is
                 ' blocked meanwhile.
                 Shell(IO.Path.Combine(Application.StartupPath, "SK5009.exe"), AppWinStyle.NormalFocus, True)
@@ -426,16 +426,16 @@ Public Class Frm店間移動表
     End Sub
 
     Private Function fnc明細集計() As Boolean
-        Dim ddd As DataRow
+        Dim dr As DataRow
         Dim ii As Integer, jj As Integer
 
-        Dim shoin As Integer
-        Dim strIdotz_From As Integer
-        Dim strIdotz_To As Integer
+        Dim intRowCNT As Integer
+        Dim intDateFrom As Integer
+        Dim intDateTo As Integer
         Dim intColor As Integer
         Dim strColor1 As String
-        Dim intKosu As Decimal
-        Dim intCalc As Decimal
+        Dim decKosu As Decimal
+        Dim decCalc As Decimal
 
         Dim keyColumn(2) As DataColumn
         Dim keyInput(2) As Object
@@ -487,7 +487,7 @@ Public Class Frm店間移動表
             .gParaヒント(10).strHinto = " /*+ INDEX(zaitz zaitz_idx_1) */ "
 
             .gPara基本(26).blnWhereFlag = True  '品番
-            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.ToString.Trim
+            .gstrHINBANFrom = mFrmSK5017.txt品番From.Text.Trim
             .gstrHINBANTo = .gstrHINBANFrom
 
             gobj日付管理.mintStartDate = gintSTART_Date
@@ -496,20 +496,20 @@ Public Class Frm店間移動表
             ' If none of the three options is checked, both bounds stay 0. Fnc年月範囲取得 runs only for
             ' the third option.
             If mFrmSK5017.rbn1_1.Checked = True Then
-                strIdotz_From = gobj日付管理.mintStartDate
-                strIdotz_To = gobj日付管理.mintEndDate
+                intDateFrom = gobj日付管理.mintStartDate
+                intDateTo = gobj日付管理.mintEndDate
             ElseIf mFrmSK5017.rbn1_2.Checked = True Then
-                strIdotz_From = gobj日付管理.mintStart週日付
-                strIdotz_To = gobj日付管理.mintEnd週日付
+                intDateFrom = gobj日付管理.mintStart週日付
+                intDateTo = gobj日付管理.mintEnd週日付
             ElseIf mFrmSK5017.rbn1_3.Checked = True Then
                 gobj日付管理.Fnc年月範囲取得()
-                strIdotz_From = gobj日付管理.mintStart月日付
-                strIdotz_To = gobj日付管理.mintEnd月日付
+                intDateFrom = gobj日付管理.mintStart月日付
+                intDateTo = gobj日付管理.mintEnd月日付
             End If
 
             .gPara基本(1).blnWhereFlag = True  '日付
-            .gPara基本(1).lngFrom = strIdotz_From
-            .gPara基本(1).lngTo = strIdotz_To
+            .gPara基本(1).lngFrom = intDateFrom
+            .gPara基本(1).lngTo = intDateTo
 
             .gintDataTableNo = 1
             ' The aggregation runs as a modal, minimised form, and its results are read from
@@ -522,9 +522,9 @@ Public Class Frm店間移動表
         CntFP.cntsubFP_Disp(6)
         ' CInt rounds halves to even, so 4 rows give 2, 5 give 3 and 6 give 4; the result only
         ' scales the progress bar.
-        shoin = CInt((mFrm集計明細.gudtOutTable_1.Rows.Count + 1) / 2)
-        CntFP.mcntFPintPbar(0) = shoin * 10
-        CntFP.mcntFPintPbar(1) = shoin
+        intRowCNT = CInt((mFrm集計明細.gudtOutTable_1.Rows.Count + 1) / 2)
+        CntFP.mcntFPintPbar(0) = intRowCNT * 10
+        CntFP.mcntFPintPbar(1) = intRowCNT
 
         '作成済のためレイアウトのみ設定
         mdtbTTL.Clear()
@@ -542,7 +542,7 @@ Public Class Frm店間移動表
         mdtbTTL.PrimaryKey = keyColumn
 
         ProductObj.mintKaisya = gintIni会社
-        ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.ToString().Trim()
+        ProductObj.mstrHINBAN = mFrmSK5017.txt品番From.Text.Trim()
         ProductObj.Fnc品番在庫一括取得(mdtb商品在庫)
 
         ' Every stock row registers its colour under store 0 in mdtbTTL. This makes the
@@ -563,29 +563,29 @@ Public Class Frm店間移動表
                 mdtbJAN.PrimaryKey = keyColumn
             End If
             ' The first JAN found for a store, colour and size is kept; later ones are ignored.
-            ddd = mdtbJAN.Rows.Find(keyInput)
-            If ddd Is Nothing Then
-                ddd = mdtbJAN.NewRow()
-                ddd("店舗") = CInt(keyInput(0))
-                ddd("カラー") = CInt(keyInput(1))
-                ddd("サイズ") = CInt(keyInput(2))
-                ddd("JAN") = CLng(mdtb商品在庫.Rows(ii)("CD"))
-                mdtbJAN.Rows.Add(ddd)
+            dr = mdtbJAN.Rows.Find(keyInput)
+            If dr Is Nothing Then
+                dr = mdtbJAN.NewRow()
+                dr("店舗") = CInt(keyInput(0))
+                dr("カラー") = CInt(keyInput(1))
+                dr("サイズ") = CInt(keyInput(2))
+                dr("JAN") = CLng(mdtb商品在庫.Rows(ii)("CD"))
+                mdtbJAN.Rows.Add(dr)
             End If
 
             keyInput(0) = 0
             keyInput(1) = CInt(mdtb商品在庫.Rows(ii)("COLONO"))
             keyInput(2) = CInt(mdtb商品在庫.Rows(ii)("SIZENO"))
 
-            ddd = mdtbTTL.Rows.Find(keyInput)
-            If ddd Is Nothing Then
-                ddd = mdtbTTL.NewRow()
-                ddd("店舗") = CInt(keyInput(0))
-                ddd("カラー") = CInt(keyInput(1))
-                ddd("サイズ") = CInt(keyInput(2))
-                ddd("売上数") = 0D
-                ddd("在庫数") = 0D
-                mdtbTTL.Rows.Add(ddd)
+            dr = mdtbTTL.Rows.Find(keyInput)
+            If dr Is Nothing Then
+                dr = mdtbTTL.NewRow()
+                dr("店舗") = CInt(keyInput(0))
+                dr("カラー") = CInt(keyInput(1))
+                dr("サイズ") = CInt(keyInput(2))
+                dr("売上数") = 0D
+                dr("在庫数") = 0D
+                mdtbTTL.Rows.Add(dr)
             End If
         Next
 
@@ -621,28 +621,28 @@ Public Class Frm店間移動表
                     keyColumn(2) = mdtbJAN.Columns("サイズ")
                     mdtbJAN.PrimaryKey = keyColumn
                 End If
-                ddd = mdtbJAN.Rows.Find(keyInput)
-                If ddd Is Nothing Then
-                    ddd = mdtbJAN.NewRow()
-                    ddd("店舗") = CInt(keyInput(0))
-                    ddd("カラー") = CInt(keyInput(1))
-                    ddd("サイズ") = CInt(keyInput(2))
-                    ddd("JAN") = ProductObj.mudtSYOHN(0).mlngCD
-                    mdtbJAN.Rows.Add(ddd)
+                dr = mdtbJAN.Rows.Find(keyInput)
+                If dr Is Nothing Then
+                    dr = mdtbJAN.NewRow()
+                    dr("店舗") = CInt(keyInput(0))
+                    dr("カラー") = CInt(keyInput(1))
+                    dr("サイズ") = CInt(keyInput(2))
+                    dr("JAN") = ProductObj.mudtSYOHN(0).mlngCD
+                    mdtbJAN.Rows.Add(dr)
                 End If
 
 
                 keyInput(0) = 0
-                ddd = mdtbTTL.Rows.Find(keyInput)
-                If ddd Is Nothing Then
-                    ddd = mdtbTTL.NewRow()
-                    ddd("店舗") = CInt(keyInput(0))
-                    ddd("カラー") = CInt(keyInput(1))
-                    ddd("サイズ") = CInt(keyInput(2))
-                    ddd("売上数") = CDec(mFrm集計明細.gudtOutTable_1.Rows(ii)("TOT1_KOSU"))
-                    mdtbTTL.Rows.Add(ddd)
+                dr = mdtbTTL.Rows.Find(keyInput)
+                If dr Is Nothing Then
+                    dr = mdtbTTL.NewRow()
+                    dr("店舗") = CInt(keyInput(0))
+                    dr("カラー") = CInt(keyInput(1))
+                    dr("サイズ") = CInt(keyInput(2))
+                    dr("売上数") = CDec(mFrm集計明細.gudtOutTable_1.Rows(ii)("TOT1_KOSU"))
+                    mdtbTTL.Rows.Add(dr)
                 Else
-                    ddd("売上数") = CDec(ddd("売上数")) + CDec(mFrm集計明細.gudtOutTable_1.Rows(ii)("TOT1_KOSU"))
+                    dr("売上数") = CDec(dr("売上数")) + CDec(mFrm集計明細.gudtOutTable_1.Rows(ii)("TOT1_KOSU"))
                 End If
             End If
 
@@ -672,8 +672,7 @@ Public Class Frm店間移動表
         ' and key. Because rows are grouped by colour, subAddColumns runs once per colour and the
         ' column blocks follow ascending colour code.
         Dim sbClone As DataTable = mdtbTTL.Clone
-        Dim sortStr As String = "カラー, サイズ, 店舗"
-        DVTable.Sort = sortStr
+        DVTable.Sort = "カラー, サイズ, 店舗"
         Dim drv As DataRowView
         For Each drv In DVTable
             sbClone.ImportRow(drv.Row)
@@ -682,9 +681,9 @@ Public Class Frm店間移動表
         mdtbTTL.Clear()
         mdtbTTL = sbClone
 
-        shoin = CInt((mdtbTTL.Rows.Count + 1) / 2)
-        CntFP.mcntFPintPbar(0) = shoin * 10
-        CntFP.mcntFPintPbar(1) = shoin * 3
+        intRowCNT = CInt((mdtbTTL.Rows.Count + 1) / 2)
+        CntFP.mcntFPintPbar(0) = intRowCNT * 10
+        CntFP.mcntFPintPbar(1) = intRowCNT * 3
 
         strColor1 = Nothing
         intColor = -1
@@ -696,10 +695,10 @@ Public Class Frm店間移動表
                 intColor = CInt(mdtbTTL.Rows(ii)("カラー"))
                 subAddColumns(intColor, strColor1)
             End If
-            intCalc = CDec(mdtbTTL.Rows(ii)("売上数"))
-            intKosu = CDec(mdtb明細.Rows(jj)("売" & strColor1)) + intCalc
+            decCalc = CDec(mdtbTTL.Rows(ii)("売上数"))
+            decKosu = CDec(mdtb明細.Rows(jj)("売" & strColor1)) + decCalc
 
-            mdtb明細.Rows(jj)("売" & strColor1) = intKosu
+            mdtb明細.Rows(jj)("売" & strColor1) = decKosu
         Next
 
         ReDim keyColumn(0)
@@ -709,9 +708,9 @@ Public Class Frm店間移動表
         mdtb明細.PrimaryKey = keyColumn
 
         '前月在庫
-        shoin = CInt((mFrm集計明細.gudtOutTable_1.Rows.Count + 2) / 4)
-        CntFP.mcntFPintPbar(0) = shoin * 10
-        CntFP.mcntFPintPbar(1) = shoin * 5
+        intRowCNT = CInt((mFrm集計明細.gudtOutTable_1.Rows.Count + 2) / 4)
+        CntFP.mcntFPintPbar(0) = intRowCNT * 10
+        CntFP.mcntFPintPbar(1) = intRowCNT * 5
 
         strColor1 = Nothing
         ReDim ProductObj.mudtSYOHN(0)
@@ -726,9 +725,9 @@ Public Class Frm店間移動表
             jj = CInt(mFrm集計明細.gudtOutTable_1.Rows(ii)("GTENPO"))
 
             keyInput(0) = jj
-            ddd = mdtb明細.Rows.Find(keyInput)
+            dr = mdtb明細.Rows.Find(keyInput)
 
-            If ddd Is Nothing = False Then
+            If dr Is Nothing = False Then
                 ProductObj.mudtSYOHN(0).mintKAISYA = gintIni会社
                 ProductObj.mudtSYOHN(0).mintTENPO = jj
                 ProductObj.mudtSYOHN(0).mlngCD = CLng(mFrm集計明細.gudtOutTable_1.Rows(ii)("GSYOHN"))
@@ -739,12 +738,12 @@ Public Class Frm店間移動表
                     intColor = ProductObj.mudtSYOHN(0).mintCOLONO
                     subAddColumns(intColor, strColor1)
 
-                    intCalc = CDec(mFrm集計明細.gudtOutTable_1.Rows(ii)("TOT1_KOSU"))
-                    intKosu = CDec(ddd("売" & strColor1)) + intCalc
+                    decCalc = CDec(mFrm集計明細.gudtOutTable_1.Rows(ii)("TOT1_KOSU"))
+                    decKosu = CDec(dr("売" & strColor1)) + decCalc
 
-                    ddd("売" & strColor1) = intKosu
-                    ddd("出" & strColor1) = 0
-                    ddd("入" & strColor1) = 0
+                    dr("売" & strColor1) = decKosu
+                    dr("出" & strColor1) = 0
+                    dr("入" & strColor1) = 0
                 End If
             End If
 
@@ -760,48 +759,48 @@ Public Class Frm店間移動表
         ' colour has several sizes, their stock rows are summed.
         For ii = 0 To mdtb商品在庫.Rows.Count - 1
             keyInput(0) = CInt(mdtb商品在庫.Rows(ii)("TENPO"))
-            ddd = mdtb明細.Rows.Find(keyInput)
+            dr = mdtb明細.Rows.Find(keyInput)
 
-            If ddd Is Nothing = False Then
+            If dr Is Nothing = False Then
                 strColor1 = Format(mdtb商品在庫.Rows(ii)("COLONO"), "0000")
-                ddd("前" & strColor1) = CDec(ddd("前" & strColor1)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
-                ddd("後" & strColor1) = CDec(ddd("後" & strColor1)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
+                dr("前" & strColor1) = CDec(dr("前" & strColor1)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
+                dr("後" & strColor1) = CDec(dr("後" & strColor1)) + CDec(mdtb商品在庫.Rows(ii)("ZKOSU"))
             End If
 
         Next
 
         '店舗計計算
         For jj = 2 To mdtb明細.Columns.Count - 1 Step 5
-            intCalc = 0
+            decCalc = 0
             For ii = 1 To mdtb明細.Rows.Count - 1
-                intCalc = intCalc + CDec(mdtb明細.Rows(ii)(jj))
+                decCalc = decCalc + CDec(mdtb明細.Rows(ii)(jj))
             Next
-            mdtb明細.Rows(0)(jj) = intCalc
+            mdtb明細.Rows(0)(jj) = decCalc
         Next
 
-        CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + (shoin \ 4)
+        CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + (intRowCNT \ 4)
         CntFP.cntsubFP_Disp(6)
 
         For jj = 3 To mdtb明細.Columns.Count - 1 Step 5
-            intCalc = 0
+            decCalc = 0
             For ii = 1 To mdtb明細.Rows.Count - 1
-                intCalc = intCalc + CDec(mdtb明細.Rows(ii)(jj))
+                decCalc = decCalc + CDec(mdtb明細.Rows(ii)(jj))
             Next
-            mdtb明細.Rows(0)(jj) = intCalc
+            mdtb明細.Rows(0)(jj) = decCalc
         Next
 
-        CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + (shoin \ 4)
+        CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + (intRowCNT \ 4)
         CntFP.cntsubFP_Disp(6)
 
         For jj = 6 To mdtb明細.Columns.Count - 1 Step 5
-            intCalc = 0
+            decCalc = 0
             For ii = 1 To mdtb明細.Rows.Count - 1
-                intCalc = intCalc + CDec(mdtb明細.Rows(ii)(jj))
+                decCalc = decCalc + CDec(mdtb明細.Rows(ii)(jj))
             Next
-            mdtb明細.Rows(0)(jj) = intCalc
+            mdtb明細.Rows(0)(jj) = decCalc
         Next
 
-        CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + (shoin \ 4)
+        CntFP.mcntFPintPbar(1) = CntFP.mcntFPintPbar(1) + (intRowCNT \ 4)
         CntFP.cntsubFP_Disp(6)
 
         mrs表5明細.DataSource = mdtb明細
@@ -816,7 +815,7 @@ Public Class Frm店間移動表
             End If
         End If
 
-        CntFP.mcntFPintPbar(1) = shoin * 10
+        CntFP.mcntFPintPbar(1) = intRowCNT * 10
         CntFP.cntsubFP_Disp(6)
 
         CntFP.mcntFPstrMsg = ""
@@ -832,7 +831,7 @@ Public Class Frm店間移動表
     Private Sub subAddColumns(ByVal inColor As Integer, ByRef ColName As String, Optional ByVal inKosu As Decimal = 0)
         Dim ii As Integer
         Dim i As Integer
-        Dim ddd As DataRow
+        Dim dr As DataRow
         Dim sCell As String
         Dim keyColumn(0) As DataColumn
         Dim keyInput(0) As Object
@@ -865,27 +864,27 @@ Public Class Frm店間移動表
             gdtbカラー.PrimaryKey = keyColumn
 
             keyInput(0) = inColor
-            ddd = gdtbカラー.Rows.Find(keyInput)
-            If ddd Is Nothing Then
+            dr = gdtbカラー.Rows.Find(keyInput)
+            If dr Is Nothing Then
                 ' Unknown colour codes show the code in place of a name.
                 .ColumnHeaders(ii, 0).Caption = "* 未登録(" & Format(keyInput(0), "0000") & ") *"
             Else
-                .ColumnHeaders(ii, 0).Caption = ddd("NM").ToString.Trim
+                .ColumnHeaders(ii, 0).Caption = dr("NM").ToString.Trim
             End If
             .ColumnHeaders.Merge(New TRange(ii, 0, ii + 4, 0))
 
-            .ColumnHeaders(ii, 1).Caption = gudt項目Data(16).mstrName.Trim
-            .ColumnHeaders(ii + 1, 1).Caption = gudt項目Data(17).mstrName.Trim
-            .ColumnHeaders(ii + 2, 1).Caption = gudt項目Data(18).mstrName.Trim
-            .ColumnHeaders(ii + 3, 1).Caption = gudt項目Data(19).mstrName.Trim
-            .ColumnHeaders(ii + 4, 1).Caption = gudt項目Data(20).mstrName.Trim
+            .ColumnHeaders(ii, 1).Caption = gudt項目Data(C_表5売上).mstrName.Trim
+            .ColumnHeaders(ii + 1, 1).Caption = gudt項目Data(C_表5前在).mstrName.Trim
+            .ColumnHeaders(ii + 2, 1).Caption = gudt項目Data(C_表5移動出).mstrName.Trim
+            .ColumnHeaders(ii + 3, 1).Caption = gudt項目Data(C_表5移動入).mstrName.Trim
+            .ColumnHeaders(ii + 4, 1).Caption = gudt項目Data(C_表5後在).mstrName.Trim
 
 
-            .ColumnHeaders.SetColumnWidth(ii, gudt項目Data(16).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(17).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 2, gudt項目Data(18).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 3, gudt項目Data(19).mintPosX)
-            .ColumnHeaders.SetColumnWidth(ii + 4, gudt項目Data(20).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii, gudt項目Data(C_表5売上).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 1, gudt項目Data(C_表5前在).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 2, gudt項目Data(C_表5移動出).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 3, gudt項目Data(C_表5移動入).mintPosX)
+            .ColumnHeaders.SetColumnWidth(ii + 4, gudt項目Data(C_表5後在).mintPosX)
 
             ' Template column ii is bound to data column ii + 2, after 店舗CD and 店舗名.
             .Cells(ii, 0).DataField = "売" & ColName
@@ -924,20 +923,20 @@ Public Class Frm店間移動表
         For ii = 0 To mdtb店舗.Rows.Count - 1
             keyInput(0) = CInt(mdtb店舗.Rows(ii)("店舗CD"))
 
-            ddd = mdtb明細.Rows.Find(keyInput)
-            ddd("売" & ColName) = 0
-            ddd("前" & ColName) = 0
-            ddd("出" & ColName) = 0
-            ddd("入" & ColName) = 0
-            ddd("後" & ColName) = 0
+            dr = mdtb明細.Rows.Find(keyInput)
+            dr("売" & ColName) = 0
+            dr("前" & ColName) = 0
+            dr("出" & ColName) = 0
+            dr("入" & ColName) = 0
+            dr("後" & ColName) = 0
         Next
     End Sub
 
     Private Sub mrs表5明細_Click(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MClickEventArgs) Handles mrs表5明細.CellClick
-        Dim lngRow As Integer
-        Dim lngColumn As Integer
-        Dim mdtb明細A As DataRow
-        Dim mdtb明細B As DataRow
+        Dim intRow As Integer
+        Dim intColumn As Integer
+        Dim dr移動 As DataRow
+        Dim dr明細 As DataRow
         Dim keyColumn(3) As DataColumn
         Dim colInput(0) As Object
         Dim keyInput(3) As Object
@@ -946,17 +945,17 @@ Public Class Frm店間移動表
 #Region "Function_移動先設定"
         ' The grid row index is used directly as the table row index. Row 0 is TTL and is never a
         ' source.
-        lngRow = mrs表5明細.ActiveMRowIndex
+        intRow = mrs表5明細.ActiveMRowIndex
 
-        If lngRow < 1 Then Exit Sub
-        lngColumn = mrs表5明細.ActivePosition.Column
+        If intRow < 1 Then Exit Sub
+        intColumn = mrs表5明細.ActivePosition.Column
         ' Only 出 (out) cells open the dialog. Template column c is bound to data column c + 2, and
         ' each colour block runs 売, 前, 出, 入, 後, so 出 sits at template columns 2, 7, 12 and so on.
-        ' Below, data column lngColumn+1 is 前, +2 is 出, +3 is 入 and +4 is 後.
-        If lngColumn Mod 5 <> 2 Then Exit Sub
+        ' Below, data column intColumn+1 is 前, +2 is 出, +3 is 入 and +4 is 後.
+        If intColumn Mod 5 <> 2 Then Exit Sub
 
         ' A store with no stock before the move (前 zero or less) cannot be a source.
-        If CInt(mdtb明細.Rows(lngRow)(lngColumn + 1)) <= 0 Then Exit Sub
+        If CInt(mdtb明細.Rows(intRow)(intColumn + 1)) <= 0 Then Exit Sub
 
         With mobj移動先設定.gdtb移動
             If .Columns.Count = 0 Then
@@ -980,17 +979,17 @@ Public Class Frm店間移動表
 
         ' Data column names are one letter followed by the four-digit colour code, so characters 2
         ' to 5 give the code; for example, "前0012" gives "0012".
-        strColor = Mid(mdtb明細.Columns(lngColumn + 1).ColumnName.ToString, 2, 4)
+        strColor = Mid(mdtb明細.Columns(intColumn + 1).ColumnName, 2, 4)
 
         mobj移動先設定.gintColor = CInt(strColor)
         mobj移動先設定.gintSize = 0
         mobj移動先設定.dgv移動先店舗.Rows.Clear()
 
-        mobj移動先設定.txt移動元店舗.Text = mdtb明細.Rows(lngRow)(0).ToString()
-        mobj移動先設定.lbl移動元店舗名.Text = mdtb明細.Rows(lngRow)(1).ToString()
-        mobj移動先設定.txt移動元在庫.Text = Format(CDec(mdtb明細.Rows(lngRow)(lngColumn + 1)), "#0")
+        mobj移動先設定.txt移動元店舗.Text = mdtb明細.Rows(intRow)(0).ToString()
+        mobj移動先設定.lbl移動元店舗名.Text = mdtb明細.Rows(intRow)(1).ToString()
+        mobj移動先設定.txt移動元在庫.Text = Format(CDec(mdtb明細.Rows(intRow)(intColumn + 1)), "#0")
 
-        mobj移動先設定.lblカラー.Text = mrs表5明細.ColumnHeaders(lngColumn - 2, 0).Caption
+        mobj移動先設定.lblカラー.Text = mrs表5明細.ColumnHeaders(intColumn - 2, 0).Caption
         mobj移動先設定.lblサイズ.Text = Nothing
 
         ' Each existing transfer from this source for this colour has its 移動入 copied into 変更前
@@ -998,15 +997,15 @@ Public Class Frm店間移動表
         ' below, so an edited transfer moves only the change and not the whole quantity again.
         For jj As Integer = 0 To mdtb明細.Rows.Count - 1
             For ii As Integer = 0 To mdtb明細.Rows.Count - 1
-                keyInput(0) = CInt(mdtb明細.Rows(lngRow)(0))
+                keyInput(0) = CInt(mdtb明細.Rows(intRow)(0))
                 keyInput(1) = CInt(mdtb明細.Rows(ii)(0))
                 keyInput(2) = CInt(strColor)
                 keyInput(3) = 0
 
-                mdtb明細A = mobj移動先設定.gdtb移動.Rows.Find(keyInput)
+                dr移動 = mobj移動先設定.gdtb移動.Rows.Find(keyInput)
 
-                If mdtb明細A Is Nothing = False Then
-                    mdtb明細A(5) = mdtb明細A(4)
+                If dr移動 Is Nothing = False Then
+                    dr移動(5) = dr移動(4)
                 End If
 
             Next
@@ -1028,27 +1027,27 @@ Public Class Frm店間移動表
         ' The grid is unbound while cells in several rows change, then rebound once afterwards.
         mrs表5明細.DataSource = Nothing
 
-        mdtb明細.Rows(lngRow)(lngColumn + 2) = CDec(mobj移動先設定.txt移動先合計.Text)
+        mdtb明細.Rows(intRow)(intColumn + 2) = CDec(mobj移動先設定.txt移動先合計.Text)
         ' After equals before plus in minus the new out total. For example, 前 10, 入 2 and an out
         ' total of 5 give 後 7.
-        mdtb明細.Rows(lngRow)(lngColumn + 4) = CDec(mdtb明細.Rows(lngRow)(lngColumn + 1)) + CDec(mdtb明細.Rows(lngRow)(lngColumn + 3)) - CDec(mobj移動先設定.txt移動先合計.Text)
+        mdtb明細.Rows(intRow)(intColumn + 4) = CDec(mdtb明細.Rows(intRow)(intColumn + 1)) + CDec(mdtb明細.Rows(intRow)(intColumn + 3)) - CDec(mobj移動先設定.txt移動先合計.Text)
 
 
-        keyInput(0) = CInt(mdtb明細.Rows(lngRow)("店舗CD"))
+        keyInput(0) = CInt(mdtb明細.Rows(intRow)("店舗CD"))
 
         For jj As Integer = 0 To mobj移動先設定.gdtb移動.Rows.Count - 1
-            mdtb明細A = mobj移動先設定.gdtb移動.Rows(jj)
+            dr移動 = mobj移動先設定.gdtb移動.Rows(jj)
 
-            If CDec(mdtb明細A(0)) = CDec(keyInput(0)) And CInt(mdtb明細A(2)) = CInt(Mid(strColor, 1, 4)) Then
-                colInput(0) = CInt(mdtb明細A(1))
+            If CDec(dr移動(0)) = CDec(keyInput(0)) And CInt(dr移動(2)) = CInt(Mid(strColor, 1, 4)) Then
+                colInput(0) = CInt(dr移動(1))
 
-                mdtb明細B = mdtb明細.Rows.Find(colInput)
+                dr明細 = mdtb明細.Rows.Find(colInput)
 
-                If mdtb明細B Is Nothing = False Then
+                If dr明細 Is Nothing = False Then
                     ' Only the change is applied. A destination that had 3 before the dialog and 5
                     ' after gains 2 in both 入 and 後.
-                    mdtb明細B("入" & strColor) = CDec(mdtb明細B("入" & strColor)) - CDec(mdtb明細A(5)) + CDec(mdtb明細A(4))
-                    mdtb明細B("後" & strColor) = CDec(mdtb明細B("後" & strColor)) - CDec(mdtb明細A(5)) + CDec(mdtb明細A(4))
+                    dr明細("入" & strColor) = CDec(dr明細("入" & strColor)) - CDec(dr移動(5)) + CDec(dr移動(4))
+                    dr明細("後" & strColor) = CDec(dr明細("後" & strColor)) - CDec(dr移動(5)) + CDec(dr移動(4))
                 End If
             End If
         Next
@@ -1057,13 +1056,13 @@ Public Class Frm店間移動表
         ' rebuilt from every store row.
         For jj As Integer = 0 To mdtb明細.Rows.Count - 1
             If jj = 0 Then
-                mdtb明細.Rows(0)(lngColumn + 2) = 0
-                mdtb明細.Rows(0)(lngColumn + 3) = 0
-                mdtb明細.Rows(0)(lngColumn + 4) = 0
+                mdtb明細.Rows(0)(intColumn + 2) = 0
+                mdtb明細.Rows(0)(intColumn + 3) = 0
+                mdtb明細.Rows(0)(intColumn + 4) = 0
             Else
-                mdtb明細.Rows(0)(lngColumn + 2) = CDec(mdtb明細.Rows(0)(lngColumn + 2)) + CDec(mdtb明細.Rows(jj)(lngColumn + 2))
-                mdtb明細.Rows(0)(lngColumn + 3) = CDec(mdtb明細.Rows(0)(lngColumn + 3)) + CDec(mdtb明細.Rows(jj)(lngColumn + 3))
-                mdtb明細.Rows(0)(lngColumn + 4) = CDec(mdtb明細.Rows(0)(lngColumn + 4)) + CDec(mdtb明細.Rows(jj)(lngColumn + 4))
+                mdtb明細.Rows(0)(intColumn + 2) = CDec(mdtb明細.Rows(0)(intColumn + 2)) + CDec(mdtb明細.Rows(jj)(intColumn + 2))
+                mdtb明細.Rows(0)(intColumn + 3) = CDec(mdtb明細.Rows(0)(intColumn + 3)) + CDec(mdtb明細.Rows(jj)(intColumn + 3))
+                mdtb明細.Rows(0)(intColumn + 4) = CDec(mdtb明細.Rows(0)(intColumn + 4)) + CDec(mdtb明細.Rows(jj)(intColumn + 4))
             End If
         Next
 
