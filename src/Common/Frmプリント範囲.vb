@@ -2,8 +2,7 @@ Namespace Frmプリント範囲
 
     ''' <summary>
     ''' The suite's print-range screen. No job of this program opens it: the program keeps its screen
-    ''' definition in the structures below, reads the header it shares, and reaches the selection
-    ''' dialogs through it.
+    ''' definition in the structures below and reaches the selection dialogs through it.
     ''' </summary>
     Public Class mFrmプリント範囲
         Inherits Form
@@ -77,7 +76,6 @@ Namespace Frmプリント範囲
             Dim mstrConnand As String
         End Structure
 
-        Public CntHP As New cntHaedPanel.cntHeadPanel
         Public mcnnMate As OracleConnection
         Public gobjCommDB As clsCommDB.mclsCommDB
         Public gFrm店舗選択 As New Frm店舗選択.mFrm店舗選択

@@ -63,13 +63,9 @@ Namespace Frmメーカー選択
             Me.Text = mstr名称 & "選択"
 
             Dim dt As New DataTable
-            Dim cmd As New OracleCommand("SELECT CD, NM FROM MAKER WHERE KAISYA = :kaisya" &
-                                         " AND CD BETWEEN :cdfrom AND :cdto ORDER BY CD", gobjcommDB.mcnnMate)
-            cmd.Parameters.AddWithValue("kaisya", CInt(Val(gobjcommDB.Xml初期設定.Xml会社)))
-            cmd.Parameters.AddWithValue("cdfrom", mintmaker_S)
-            cmd.Parameters.AddWithValue("cdto", mintmaker_E)
-            Dim da As New OracleDataAdapter(cmd)
-            da.Fill(dt)
+            clsCommDB.mclsCommDB.Fill(gobjcommDB.mcnnMate, dt, "SELECT CD, NM FROM MAKER WHERE KAISYA = :kaisya" &
+                                      " AND CD BETWEEN :cdfrom AND :cdto ORDER BY CD",
+                                      "kaisya", CInt(Val(gobjcommDB.Xml初期設定.Xml会社)), "cdfrom", mintmaker_S, "cdto", mintmaker_E)
 
             ReDim mudtList(dt.Rows.Count - 1)
             lstMaker.Items.Clear()

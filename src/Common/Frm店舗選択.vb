@@ -89,13 +89,9 @@ Namespace Frm店舗選択
 
         Private Sub LoadStores()
             Dim dt As New DataTable
-            Dim cmd As New OracleCommand("SELECT CD, NM, GRUP FROM TENPO WHERE KAISYA = :kaisya" &
-                                         " AND CD BETWEEN :cdfrom AND :cdto ORDER BY GRUP, CD", Connection())
-            cmd.Parameters.AddWithValue("kaisya", CInt(Val(gobjcommDB.Xml初期設定.Xml会社)))
-            cmd.Parameters.AddWithValue("cdfrom", mintTenpo_S)
-            cmd.Parameters.AddWithValue("cdto", mintTenpo_E)
-            Dim da As New OracleDataAdapter(cmd)
-            da.Fill(dt)
+            clsCommDB.mclsCommDB.Fill(Connection(), dt, "SELECT CD, NM, GRUP FROM TENPO WHERE KAISYA = :kaisya" &
+                                      " AND CD BETWEEN :cdfrom AND :cdto ORDER BY GRUP, CD",
+                                      "kaisya", CInt(Val(gobjcommDB.Xml初期設定.Xml会社)), "cdfrom", mintTenpo_S, "cdto", mintTenpo_E)
 
             Dim groups As New List(Of Integer)
             Dim names As New List(Of String)

@@ -2,7 +2,8 @@ Namespace Frm集計明細
 
     ''' <summary>
     ''' The suite's aggregation: shown with ShowDialog, it sums the sales lines (URTZM.KOSU) per date,
-    ''' store and product under the conditions the caller set into gudtOutTable_1, then closes.
+    ''' store and product under the conditions the caller set (gPara基本, the store and item sets,
+    ''' gstrHINBANFrom/To) into gudtOutTable_1, then closes.
     ''' </summary>
     Public Class mFrm集計明細
         Inherits Form

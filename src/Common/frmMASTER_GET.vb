@@ -225,8 +225,7 @@ Namespace frmMASTER_GET
                 cmd.Parameters.AddWithValue("cfrom", mlngFrom(intCond))
                 cmd.Parameters.AddWithValue("cto", mlngTo(intCond))
             End If
-            Dim da As New OracleDataAdapter(cmd)
-            da.Fill(dt)
+            Call New OracleDataAdapter(cmd).Fill(dt)
 
             lvwList.BeginUpdate()
             lvwList.Items.Clear()

@@ -18,15 +18,6 @@ Namespace System.Data.OracleClient
             Inner = New NpgsqlConnection(connectionString)
         End Sub
 
-        Public Property ConnectionString As String
-            Get
-                Return Inner.ConnectionString
-            End Get
-            Set(ByVal value As String)
-                Inner.ConnectionString = value
-            End Set
-        End Property
-
         Public ReadOnly Property State As ConnectionState
             Get
                 Return Inner.State
@@ -42,11 +33,7 @@ Namespace System.Data.OracleClient
         End Sub
 
         Public Function BeginTransaction() As OracleTransaction
-            Return New OracleTransaction(Me, Inner.BeginTransaction())
-        End Function
-
-        Public Function CreateCommand() As OracleCommand
-            Return New OracleCommand("", Me)
+            Return New OracleTransaction(Inner.BeginTransaction())
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -58,18 +45,10 @@ Namespace System.Data.OracleClient
         Implements IDisposable
 
         Friend ReadOnly Inner As NpgsqlTransaction
-        Private ReadOnly mConnection As OracleConnection
 
-        Friend Sub New(ByVal connection As OracleConnection, ByVal inner As NpgsqlTransaction)
-            mConnection = connection
+        Friend Sub New(ByVal inner As NpgsqlTransaction)
             Me.Inner = inner
         End Sub
-
-        Public ReadOnly Property Connection As OracleConnection
-            Get
-                Return mConnection
-            End Get
-        End Property
 
         Public Sub Commit()
             Inner.Commit()
@@ -90,10 +69,6 @@ Namespace System.Data.OracleClient
         Friend ReadOnly Inner As NpgsqlCommand
         Private mConnection As OracleConnection
         Private mTransaction As OracleTransaction
-
-        Public Sub New()
-            Inner = New NpgsqlCommand()
-        End Sub
 
         Public Sub New(ByVal commandText As String, ByVal connection As OracleConnection)
             Inner = New NpgsqlCommand(commandText)

@@ -179,7 +179,7 @@ Public Class AllocationTests
 
         Ui.Press(f, Keys.F12, False)
         Ui.AnswerMessage(DialogResult.Yes)
-        Assert.Equal(serial & "/1/11/1/4900000000011/3", String.Join(" ", Db.Table("SELECT DENP, TENPO, OUTTENPO, COLONO, JAN, KOSU FROM BUNPAI WHERE BFLAG = 4 AND DENP >= " & serial).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("/", r.ItemArray))))
+        Assert.Equal(serial & "/1/11/1/4900000000011/3", Allocations(serial, 4))
         CloseAll(f)
     End Sub
 

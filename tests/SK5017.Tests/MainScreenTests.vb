@@ -58,7 +58,7 @@ Public Class MainScreenTests
         Assert.Equal({"", "0", ""}, Texts(f.lbl商品From, f.txtブランドFrom, f.lblブランドFrom))
         Assert.True(Enabled(f.txtブランドFrom)(0))
 
-        ' No product: on to the brand box, where an unknown brand stays (issue 8 item 7).
+        ' No product: on to the brand box, where an unknown brand stays.
         Ui.Type(f.txt商品From, "0")
         Ui.Press(f, Keys.Enter)
         Assert.Same(f.txtブランドFrom, Focused())

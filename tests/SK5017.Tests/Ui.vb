@@ -6,7 +6,7 @@ Imports System.Threading
 ''' press its keys.
 ''' </summary>
 Public Module Ui
-    Private mMain As Form
+    Private mMain As SK5017.mFrmSK5017
     Private ReadOnly mLock As New Object
 
     ''' <summary>The running main screen; starts the program on first use.</summary>
@@ -20,14 +20,14 @@ Public Module Ui
                     t.Start()
                     Dim until As Date = Now.AddSeconds(60)
                     ' Shown ends by turning on the operator key (13).
-                    While mMain Is Nothing OrElse Not mMain.IsHandleCreated OrElse Not CType(mMain.Invoke(Function() CType(mMain, SK5017.mFrmSK5017).CntFP.mcntFPintF_FUNC(13)), Boolean)
+                    While mMain Is Nothing OrElse Not mMain.IsHandleCreated OrElse Not CType(mMain.Invoke(Function() mMain.CntFP.mcntFPintF_FUNC(13)), Boolean)
                         If Now > until Then Throw New TimeoutException("main screen did not start")
                         Thread.Sleep(100)
                         mMain = Application.OpenForms.OfType(Of SK5017.mFrmSK5017)().FirstOrDefault()
                     End While
                     Wait()
                 End If
-                Return CType(mMain, SK5017.mFrmSK5017)
+                Return mMain
             End SyncLock
         End Get
     End Property
@@ -71,7 +71,7 @@ Public Module Ui
         Return CType(WaitForm(Function(f) TypeOf f Is T, seconds), T)
     End Function
 
-    ''' <summary>Waits until no form matches any more.</summary>
+    ''' <summary>Waits until the form is hidden or disposed, then lets the program settle.</summary>
     Public Sub WaitClosed(ByVal f As Form, Optional ByVal seconds As Integer = 20)
         Dim until As Date = Now.AddSeconds(seconds)
         While Run(Function() f.Visible AndAlso Not f.IsDisposed)
@@ -81,7 +81,7 @@ Public Module Ui
         Wait()
     End Sub
 
-    ''' <summary>The text of a message box (Mono draws it itself), or the form's controls' text.</summary>
+    ''' <summary>The text of a message box (Mono draws it itself), or else the form's own Text.</summary>
     Public Function MessageText(ByVal f As Form, Optional ByVal onProgram As Boolean = True) As String
         Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         If fi Is Nothing Then Return f.Text
