@@ -179,7 +179,7 @@ Public Class Frm店別SKU別売上在庫数
 
     End Sub
 
-    Private Sub Frm店別色別売上在庫数_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub Frm店別SKU別売上在庫数_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim ii As Integer
 
         gHeaderTitle = gudt項目Data(C_表7明細).mstrMemo1.TrimEnd

@@ -37,7 +37,7 @@ Public Class Frm店間移動表
     End Property
     Public mint基準日 As Integer
 
-    Private Sub Frm店別色別売上在庫数_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Frm店間移動表_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Holding Shift shows panel page 2; KeyUp shows page 1 again when it is released.
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(2)
@@ -48,14 +48,14 @@ Public Class Frm店間移動表
         End If
     End Sub
 
-    Private Sub Frm店別色別売上在庫数_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub Frm店間移動表_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(1)
         End If
         e.Handled = True
     End Sub
 
-    Private Sub Frm店別色別売上在庫数_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm店間移動表_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim AryMAction(0) As GrapeCity.Win.ElTabelle.MKeyAction
 
         'カーソルをビジー状態にする
@@ -170,7 +170,7 @@ Public Class Frm店間移動表
 
     End Sub
 
-    Private Sub Frm店別色別売上在庫数_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub Frm店間移動表_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim ii As Integer
 
         gHeaderTitle = gudt項目Data(C_表5明細).mstrMemo1.TrimEnd()
@@ -215,7 +215,7 @@ Public Class Frm店間移動表
 
         CntFP.cntsubFP_Disp(1)
 
-#Region "Frm店別色別売上在庫数_Load_データ取得"
+#Region "Frm店間移動表_Load_データ取得"
 
         ' With no data the form has closed itself.
         If fnc明細集計() = False Then Exit Sub
