@@ -95,13 +95,10 @@ Namespace clsCommDB
         ''' <summary>Loads message (intNo1, intNo2) into mstrMsg_1 / mstrMsg_2; True when found.</summary>
         Public Function FncGET_MSG(ByVal intNo1 As Integer, ByVal intNo2 As Integer) As Boolean
             Dim dt As New DataTable
-            Dim cmd As New OracleCommand("SELECT MSG1, MSG2 FROM MSG WHERE NO1 = :no1 AND NO2 = :no2", mcnnMate)
-            cmd.Parameters.AddWithValue("no1", intNo1)
-            cmd.Parameters.AddWithValue("no2", intNo2)
             mstrMsg_1 = ""
             mstrMsg_2 = ""
             Try
-                Call New OracleDataAdapter(cmd).Fill(dt)
+                Fill(mcnnMate, dt, "SELECT MSG1, MSG2 FROM MSG WHERE NO1 = :no1 AND NO2 = :no2", "no1", intNo1, "no2", intNo2)
             Catch ex As Exception
                 Return False
             End Try
